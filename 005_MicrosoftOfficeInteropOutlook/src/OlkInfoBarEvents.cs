@@ -1,0 +1,43 @@
+namespace Microsoft.Office.Interop.Outlook {
+    /// <summary>
+    /// Info bar events. InterfaceType 2 means dispatch-only, so handlers bind by DispId, using the
+    /// same standard ids as the date control's events.
+    /// </summary>
+    [System.Runtime.InteropServices.GuidAttribute("000672F7-0000-0000-C000-000000000046")]
+    [System.Runtime.InteropServices.TypeLibTypeAttribute(((short)(4096)))]
+    [System.Runtime.InteropServices.InterfaceTypeAttribute(((short)(2)))]
+    [System.Runtime.InteropServices.ComImport()]
+    public interface OlkInfoBarEvents {
+        
+        /// <summary>
+        /// PreserveSig keeps the runtime from mapping the result of the callback to an exception.
+        /// </summary>
+        [System.Runtime.InteropServices.PreserveSigAttribute()]
+        [System.Runtime.InteropServices.DispIdAttribute(-600)]
+        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.PreserveSig | System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        void Click();
+        
+        [System.Runtime.InteropServices.PreserveSigAttribute()]
+        [System.Runtime.InteropServices.DispIdAttribute(-601)]
+        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.PreserveSig | System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        void DoubleClick();
+        
+        /// <summary>
+        /// X and Y are floats in container coordinates, following the stdole aliases.
+        /// </summary>
+        [System.Runtime.InteropServices.PreserveSigAttribute()]
+        [System.Runtime.InteropServices.DispIdAttribute(-605)]
+        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.PreserveSig | System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        void MouseDown([System.Runtime.InteropServices.In()] OlMouseButton Button, [System.Runtime.InteropServices.In()] OlShiftState Shift, [System.Runtime.InteropServices.In()] [System.Runtime.InteropServices.ComAliasNameAttribute("stdole.OLE_XPOS_CONTAINER")] float X, [System.Runtime.InteropServices.In()] [System.Runtime.InteropServices.ComAliasNameAttribute("stdole.OLE_YPOS_CONTAINER")] float Y);
+        
+        [System.Runtime.InteropServices.PreserveSigAttribute()]
+        [System.Runtime.InteropServices.DispIdAttribute(-606)]
+        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.PreserveSig | System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        void MouseMove([System.Runtime.InteropServices.In()] OlMouseButton Button, [System.Runtime.InteropServices.In()] OlShiftState Shift, [System.Runtime.InteropServices.In()] [System.Runtime.InteropServices.ComAliasNameAttribute("stdole.OLE_XPOS_CONTAINER")] float X, [System.Runtime.InteropServices.In()] [System.Runtime.InteropServices.ComAliasNameAttribute("stdole.OLE_YPOS_CONTAINER")] float Y);
+        
+        [System.Runtime.InteropServices.PreserveSigAttribute()]
+        [System.Runtime.InteropServices.DispIdAttribute(-607)]
+        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.PreserveSig | System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        void MouseUp([System.Runtime.InteropServices.In()] OlMouseButton Button, [System.Runtime.InteropServices.In()] OlShiftState Shift, [System.Runtime.InteropServices.In()] [System.Runtime.InteropServices.ComAliasNameAttribute("stdole.OLE_XPOS_CONTAINER")] float X, [System.Runtime.InteropServices.In()] [System.Runtime.InteropServices.ComAliasNameAttribute("stdole.OLE_YPOS_CONTAINER")] float Y);
+    }
+}

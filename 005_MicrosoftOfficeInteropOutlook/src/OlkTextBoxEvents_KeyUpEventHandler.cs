@@ -1,0 +1,10 @@
+namespace Microsoft.Office.Interop.Outlook
+{
+    using System.Runtime.InteropServices;
+
+    /// <summary>
+    /// KeyCode is by ref, matching the KeyUp signature in the event interface.
+    /// </summary>
+    [ComVisible(false), TypeLibType(TypeLibTypeFlags.FHidden)]
+    public delegate void OlkTextBoxEvents_KeyUpEventHandler([In] ref int KeyCode, OlShiftState Shift);
+}

@@ -1,0 +1,10 @@
+namespace Microsoft.Office.Interop.Outlook
+{
+    using System.Runtime.InteropServices;
+
+    /// <summary>
+    /// Hidden managed delegate for AfterUpdate.
+    /// </summary>
+    [ComVisible(false), TypeLibType(TypeLibTypeFlags.FHidden)]
+    public delegate void OlkTimeControlEvents_AfterUpdateEventHandler();
+}

@@ -1,0 +1,10 @@
+namespace Microsoft.Office.Interop.Outlook
+{
+    using System.Runtime.InteropServices;
+
+    /// <summary>
+    /// Handlers may set Cancel to true to veto the update.
+    /// </summary>
+    [TypeLibType(TypeLibTypeFlags.FHidden), ComVisible(false)]
+    public delegate void OlkTimeControlEvents_BeforeUpdateEventHandler([In] ref bool Cancel);
+}

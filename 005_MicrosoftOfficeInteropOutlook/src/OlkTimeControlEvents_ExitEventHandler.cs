@@ -1,0 +1,10 @@
+namespace Microsoft.Office.Interop.Outlook
+{
+    using System.Runtime.InteropServices;
+
+    /// <summary>
+    /// Handlers may set Cancel to true to keep the focus.
+    /// </summary>
+    [ComVisible(false), TypeLibType(TypeLibTypeFlags.FHidden)]
+    public delegate void OlkTimeControlEvents_ExitEventHandler([In] ref bool Cancel);
+}

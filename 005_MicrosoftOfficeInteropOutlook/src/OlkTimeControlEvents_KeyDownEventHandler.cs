@@ -1,0 +1,10 @@
+namespace Microsoft.Office.Interop.Outlook
+{
+    using System.Runtime.InteropServices;
+
+    /// <summary>
+    /// KeyCode is by ref, so a handler may replace the key.
+    /// </summary>
+    [TypeLibType(TypeLibTypeFlags.FHidden), ComVisible(false)]
+    public delegate void OlkTimeControlEvents_KeyDownEventHandler([In] ref int KeyCode, OlShiftState Shift);
+}
