@@ -108,6 +108,7 @@ PROC_ERR:
                     Next
                 End If
                 If bAddNewRecord Then
+                    datLastModifiedDate = #12:00:00 AM#
                     If IsDate(objRow("mtgDocumentModifiedDate")) Then
                         datLastModifiedDate = objRow("mtgDocumentModifiedDate")
                     End If

@@ -176,6 +176,7 @@ Err_Handler:
 				End If
 
 				If blnUpdateRec Then
+					datMaxModifiedDate = Date.MinValue
 					If IsDate(dr("mtgMeetingModifiedDate")) Then
 						datMaxModifiedDate = dr("mtgMeetingModifiedDate")
 					End If

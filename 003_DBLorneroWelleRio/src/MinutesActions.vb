@@ -186,6 +186,7 @@ ErrorHandler:
 
                 If bExists = True Then
                     'Check for concurrency clash
+                    datServerDate = Date.MinValue
                     If IsDate(datDataRow("mtgActionModifiedDate")) Then
                         datServerDate = datDataRow("mtgActionModifiedDate")
                     End If

@@ -195,6 +195,7 @@ LoadError:
             End If
         End If
 
+        RetrieveCurrentServerDateTime = True
         Exit Function
 
 TimeError:

@@ -46,7 +46,7 @@ Public Class oTasks
             strSQL = strSQL & " AND tskTaskCompleted <> '1'"
         End If
 
-        strSQL = strSQL & " ORDER BY mdatTargetDate DESC"
+        strSQL = strSQL & " ORDER BY tskTargetDate DESC"
 
         Call RetrieveDataSet(dsData, strSQL)
         If dsData.Tables.Count > 0 Then
@@ -140,7 +140,7 @@ RetrieveError:
                         ' raises an error.
                         If adoNewRow.RowState <> DataRowState.Deleted Then
                             ' only cope with those not already deleted
-                            If adoNewRow.Item("prgProgrammeTaskId") = objData.TaskId Then
+                            If adoNewRow.Item("tskTaskId") = objData.TaskId Then
                                 adoNewRow.Delete()
                                 Exit For
                             End If
