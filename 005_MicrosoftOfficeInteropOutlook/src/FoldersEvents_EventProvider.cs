@@ -250,7 +250,6 @@ namespace Microsoft.Office.Interop.Outlook
         {
             // Cleanup is shared with finalization; SuppressFinalize then stops it from running a
             // second time.
-            Finalize();
             GC.SuppressFinalize(this);
         }
     }

@@ -450,7 +450,6 @@ namespace Microsoft.Office.Interop.Outlook
 		}
 		public void Dispose ()
 		{
-			this.Finalize ();
 			System.GC.SuppressFinalize (this);
 		}
 	}
@@ -623,7 +622,6 @@ namespace Microsoft.Office.Interop.Outlook
 		}
 		public void Dispose ()
 		{
-			this.Finalize ();
 			System.GC.SuppressFinalize (this);
 		}
 	}

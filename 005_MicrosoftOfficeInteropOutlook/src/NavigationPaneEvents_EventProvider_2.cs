@@ -119,7 +119,6 @@ namespace Microsoft.Office.Interop.Outlook
 
         public void Dispose() 
         {
-            Finalize();
             System.GC.SuppressFinalize(this);
         }
     }

@@ -3,6 +3,5 @@ namespace Microsoft.Office.Interop.Outlook {
     /// Cancel is passed by reference so the handler's choice reaches the host.
     /// </summary>
     [System.Runtime.InteropServices.ComVisible(false)]
-    [System.Runtime.InteropServices.TypeLibTypeAttribute(((short)(16)))]
     public delegate void OlkDateControlEvents_BeforeUpdateEventHandler([System.Runtime.InteropServices.InAttribute()] ref bool Cancel);
 }

@@ -3,6 +3,5 @@ namespace Microsoft.Office.Interop.Outlook {
     /// Cancel is passed by reference, so the handler can ask to keep focus.
     /// </summary>
     [System.Runtime.InteropServices.ComVisible(false)]
-    [System.Runtime.InteropServices.TypeLibTypeAttribute(((short)(16)))]
     public delegate void OlkDateControlEvents_ExitEventHandler([System.Runtime.InteropServices.InAttribute()] ref bool Cancel);
 }

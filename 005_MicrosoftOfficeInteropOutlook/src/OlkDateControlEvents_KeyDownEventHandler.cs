@@ -3,6 +3,5 @@ namespace Microsoft.Office.Interop.Outlook {
     /// KeyCode is passed by reference, so a handler can rewrite it. Shift is passed in only.
     /// </summary>
     [System.Runtime.InteropServices.ComVisible(false)]
-    [System.Runtime.InteropServices.TypeLibTypeAttribute(((short)(16)))]
     public delegate void OlkDateControlEvents_KeyDownEventHandler([System.Runtime.InteropServices.InAttribute()] ref int KeyCode, [System.Runtime.InteropServices.InAttribute()] OlShiftState Shift);
 }

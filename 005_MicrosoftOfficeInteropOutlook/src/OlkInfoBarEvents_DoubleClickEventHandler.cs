@@ -3,6 +3,5 @@ namespace Microsoft.Office.Interop.Outlook {
     /// A managed-only delegate that is kept out of COM by ComVisible(false).
     /// </summary>
     [System.Runtime.InteropServices.ComVisible(false)]
-    [System.Runtime.InteropServices.TypeLibTypeAttribute(((short)(16)))]
     public delegate void OlkInfoBarEvents_DoubleClickEventHandler();
 }

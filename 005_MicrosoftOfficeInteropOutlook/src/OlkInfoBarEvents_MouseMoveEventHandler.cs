@@ -4,6 +4,5 @@ namespace Microsoft.Office.Interop.Outlook {
     /// coordinates given as floats.
     /// </summary>
     [System.Runtime.InteropServices.ComVisible(false)]
-    [System.Runtime.InteropServices.TypeLibTypeAttribute(((short)(16)))]
     public delegate void OlkInfoBarEvents_MouseMoveEventHandler([System.Runtime.InteropServices.InAttribute()] OlMouseButton Button, [System.Runtime.InteropServices.InAttribute()] OlShiftState Shift, [System.Runtime.InteropServices.InAttribute()] [System.Runtime.InteropServices.ComAliasNameAttribute("stdole.OLE_XPOS_CONTAINER")] float X, [System.Runtime.InteropServices.InAttribute()] [System.Runtime.InteropServices.ComAliasNameAttribute("stdole.OLE_YPOS_CONTAINER")] float Y);
 }

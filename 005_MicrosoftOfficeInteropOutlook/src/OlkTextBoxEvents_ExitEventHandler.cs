@@ -5,6 +5,6 @@ namespace Microsoft.Office.Interop.Outlook
     /// <summary>
     /// Handlers may set Cancel to true to keep the focus on the control.
     /// </summary>
-    [ComVisible(false), TypeLibType(TypeLibTypeFlags.FHidden)]
+    [ComVisible(false)]
     public delegate void OlkTextBoxEvents_ExitEventHandler([In] ref bool Cancel);
 }

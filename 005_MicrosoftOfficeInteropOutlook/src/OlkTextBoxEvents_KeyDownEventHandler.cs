@@ -5,6 +5,6 @@ namespace Microsoft.Office.Interop.Outlook
     /// <summary>
     /// KeyCode is by ref, so a handler may replace the key.
     /// </summary>
-    [ComVisible(false), TypeLibType(TypeLibTypeFlags.FHidden)]
+    [ComVisible(false)]
     public delegate void OlkTextBoxEvents_KeyDownEventHandler([In] ref int KeyCode, OlShiftState Shift);
 }

@@ -5,6 +5,6 @@ namespace Microsoft.Office.Interop.Outlook
     /// <summary>
     /// KeyAscii is by ref, so a handler may alter the typed character.
     /// </summary>
-    [ComVisible(false), TypeLibType(TypeLibTypeFlags.FHidden)]
+    [ComVisible(false)]
     public delegate void OlkTextBoxEvents_KeyPressEventHandler([In] ref int KeyAscii);
 }

@@ -5,6 +5,6 @@ namespace Microsoft.Office.Interop.Outlook
     /// <summary>
     /// KeyCode is by ref, matching the KeyUp signature in the event interface.
     /// </summary>
-    [ComVisible(false), TypeLibType(TypeLibTypeFlags.FHidden)]
+    [ComVisible(false)]
     public delegate void OlkTextBoxEvents_KeyUpEventHandler([In] ref int KeyCode, OlShiftState Shift);
 }

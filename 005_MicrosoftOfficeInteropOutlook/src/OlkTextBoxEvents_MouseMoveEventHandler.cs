@@ -6,6 +6,6 @@ namespace Microsoft.Office.Interop.Outlook
     /// X and Y are floats in container coordinates; the signature must mirror the event interface
     /// exactly.
     /// </summary>
-    [ComVisible(false), TypeLibType(TypeLibTypeFlags.FHidden)]
+    [ComVisible(false)]
     public delegate void OlkTextBoxEvents_MouseMoveEventHandler(OlMouseButton Button, OlShiftState Shift, [ComAliasName("stdole.OLE_XPOS_CONTAINER")] float X, [ComAliasName("stdole.OLE_YPOS_CONTAINER")] float Y);
 }

@@ -5,6 +5,6 @@ namespace Microsoft.Office.Interop.Outlook
     /// <summary>
     /// Handlers may set Cancel to true to veto the update.
     /// </summary>
-    [TypeLibType(TypeLibTypeFlags.FHidden), ComVisible(false)]
+    [ComVisible(false)]
     public delegate void OlkTimeControlEvents_BeforeUpdateEventHandler([In] ref bool Cancel);
 }

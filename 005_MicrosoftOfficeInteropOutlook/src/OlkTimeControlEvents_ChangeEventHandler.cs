@@ -5,6 +5,6 @@ namespace Microsoft.Office.Interop.Outlook
     /// <summary>
     /// Delegate for the Change event, which has no arguments.
     /// </summary>
-    [TypeLibType(TypeLibTypeFlags.FHidden), ComVisible(false)]
+    [ComVisible(false)]
     public delegate void OlkTimeControlEvents_ChangeEventHandler();
 }

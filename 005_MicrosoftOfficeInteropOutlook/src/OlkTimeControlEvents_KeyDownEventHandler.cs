@@ -5,6 +5,6 @@ namespace Microsoft.Office.Interop.Outlook
     /// <summary>
     /// KeyCode is by ref, so a handler may replace the key.
     /// </summary>
-    [TypeLibType(TypeLibTypeFlags.FHidden), ComVisible(false)]
+    [ComVisible(false)]
     public delegate void OlkTimeControlEvents_KeyDownEventHandler([In] ref int KeyCode, OlShiftState Shift);
 }

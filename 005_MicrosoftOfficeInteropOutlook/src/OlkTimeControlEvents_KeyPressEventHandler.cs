@@ -5,6 +5,6 @@ namespace Microsoft.Office.Interop.Outlook
     /// <summary>
     /// KeyAscii is by ref, so a handler may alter the character.
     /// </summary>
-    [ComVisible(false), TypeLibType(TypeLibTypeFlags.FHidden)]
+    [ComVisible(false)]
     public delegate void OlkTimeControlEvents_KeyPressEventHandler([In] ref int KeyAscii);
 }

@@ -5,6 +5,6 @@ namespace Microsoft.Office.Interop.Outlook
     /// <summary>
     /// KeyCode is by ref, matching the event interface signature.
     /// </summary>
-    [TypeLibType(TypeLibTypeFlags.FHidden), ComVisible(false)]
+    [ComVisible(false)]
     public delegate void OlkTimeControlEvents_KeyUpEventHandler([In] ref int KeyCode, OlShiftState Shift);
 }

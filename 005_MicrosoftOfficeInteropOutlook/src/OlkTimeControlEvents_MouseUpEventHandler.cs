@@ -5,6 +5,6 @@ namespace Microsoft.Office.Interop.Outlook
     /// <summary>
     /// X and Y are float container coordinates; the signature must mirror the event interface.
     /// </summary>
-    [TypeLibType(TypeLibTypeFlags.FHidden), ComVisible(false)]
+    [ComVisible(false)]
     public delegate void OlkTimeControlEvents_MouseUpEventHandler(OlMouseButton Button, OlShiftState Shift, [ComAliasName("stdole.OLE_XPOS_CONTAINER")] float X, [ComAliasName("stdole.OLE_YPOS_CONTAINER")] float Y);
 }

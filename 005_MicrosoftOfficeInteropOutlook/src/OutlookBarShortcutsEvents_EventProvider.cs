@@ -196,7 +196,6 @@ namespace Microsoft.Office.Interop.Outlook
         {
             // Runs the finalizer logic now and then suppresses the later finalizer call, so it
             // does not run a second time.
-            Finalize();
             System.GC.SuppressFinalize(this);
         }
     }
