@@ -720,7 +720,7 @@ SaveUserAccessLevels_Error:
 
                     Case "PJ", "PI"
                         dtRow = dtLevels.NewRow
-                        dtRow("mntUserAccessType") = "PRJ"
+                        dtRow("mntUserAccessType") = IIf(strNodeType = "PI", "INI", "PRJ")
                         dtRow("mntUserAccessItemId") = Val(strNodeLabel)
                         dtLevels.Rows.Add(dtRow)
 

@@ -94,7 +94,7 @@ Partial Class frmVelvidexUserDetails
         Me.btnSetAccess.Size = New System.Drawing.Size(104, 23)
         Me.btnSetAccess.TabIndex = 6
         Me.btnSetAccess.Text = "Set Access"
-        Me.btnSetAccess.Visible = False
+        Me.btnSetAccess.Visible = True
         '
         'chkDisabled
         '
@@ -156,7 +156,7 @@ Partial Class frmVelvidexUserDetails
         Me.chkRestricted.Size = New System.Drawing.Size(102, 32)
         Me.chkRestricted.TabIndex = 5
         Me.chkRestricted.Text = "Restricted"
-        Me.chkRestricted.Visible = False
+        Me.chkRestricted.Visible = True
         '
         'cboAccessLevel
         '

@@ -10,11 +10,12 @@ Module modVelvidexUserMaintenance
 
 	<STAThread()> _
 	Public Sub Main()
+		Dim blnLoginDialog As Boolean
 		
 		If CheckAppDuplication() = False Then Exit Sub
 		
 		If GetCommandLineDetails() = False Then
-			Exit Sub
+			blnLoginDialog = True
 		End If
 		
 		If PopulateConfigParameters() = False Then Exit Sub
@@ -27,6 +28,13 @@ Module modVelvidexUserMaintenance
 		If mbLicenceFailure Then
 			MsgBox(mstrCurrentMessage, 16, mstrMessageCaption)
 			End
+		End If
+		
+		If blnLoginDialog Then
+			Dim frmLogin As New frmVelvidexUserLogin
+			frmLogin.txtUsername.Text = VelvidexUser.UserName
+			frmLogin.ShowDialog()
+			If mstrCurrentUserName = "" Then Exit Sub
 		End If
 		
 		If CheckUserTable() = False Or mstrCurrentUserId = "" Then Exit Sub
@@ -165,11 +173,13 @@ Module modVelvidexUserMaintenance
 		CheckUserTable = False
 		If IsNumeric(mstrCurrentUserId) Then
 			strSQL = "SELECT * FROM mntUser WHERE mntUserID = " & mstrCurrentUserId
+		ElseIf mstrCurrentUserName <> "" Then
+			strSQL = "SELECT * FROM mntUser WHERE mntUserName = @UserName"
 		Else
 			strSQL = ""
 		End If
 		
-		If GetDataSet(objDS, strSQL) = False Then
+		If GetDataSet(objDS, strSQL, mstrCurrentUserName) = False Then
 			MsgBox("Application cannot continue due to database connection problems.", 16, mstrMessageCaption)
 			CheckUserTable = False
 			Exit Function
@@ -193,6 +203,8 @@ Module modVelvidexUserMaintenance
 						CheckUserTable = False
 						Exit Function
 					ElseIf strPassword = mstrCurrentPassword Then
+						mstrCurrentUserId = objDR("mntUserId").ToString
+						VelvidexUser.UserID = mstrCurrentUserId
 						CheckUserTable = True
 						Exit Function
 					Else
@@ -313,7 +325,7 @@ Module modVelvidexUserMaintenance
 		
 	End Function
 	
-	Public Function GetDataSet(ByRef objDS As DataSet, ByVal strSQL As String) As Boolean
+	Public Function GetDataSet(ByRef objDS As DataSet, ByVal strSQL As String, Optional ByVal strUserName As String = "") As Boolean
 		On Error GoTo DAL_R_Error
 		
 		If strSQL = "" Then
@@ -328,6 +340,7 @@ Module modVelvidexUserMaintenance
 			Dim objDA As OleDbDataAdapter
 			Dim objCB As OleDbCommandBuilder
 			objDA = New OleDbDataAdapter(strSQL, mstrConn)
+			If strUserName <> "" Then objDA.SelectCommand.Parameters.AddWithValue("@UserName", strUserName)
 			objCB = New OleDbCommandBuilder(objDA)
 			objDA.Fill(objDS)
 			objDA.Dispose()
@@ -336,6 +349,7 @@ Module modVelvidexUserMaintenance
 			Dim objDA As SqlDataAdapter
 			Dim objCB As SqlCommandBuilder
 			objDA = New SqlDataAdapter(strSQL, mstrConn)
+			If strUserName <> "" Then objDA.SelectCommand.Parameters.AddWithValue("@UserName", strUserName)
 			objCB = New SqlCommandBuilder(objDA)
 			objDA.Fill(objDS)
 			objDA.Dispose()
@@ -596,7 +610,7 @@ DAL_R_Error:
 		
 		' Add columns to the table and set their types.
 		With objDT
-			.Columns.Add("ID", Type.GetType("System.String"))
+			.Columns.Add("ID", Type.GetType("System.Int32"))
 			.Columns.Add("Text", Type.GetType("System.String"))
 		End With
 		
