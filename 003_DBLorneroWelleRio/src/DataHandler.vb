@@ -158,6 +158,7 @@ PROC_ERR:
         Dim strSQL As String
 
         On Error GoTo PROC_ERR
+        Call RetrieveCurrentServerDateTime()
         Select Case strTableName
             Case "mntConfiguration"
                 strSQL = "UPDATE " & strTableName & " SET " & strFieldName & "= " & IIf(mbAccessDatabase, "?", "@Value")
