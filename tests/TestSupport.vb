@@ -59,35 +59,52 @@ Public Class SqlStandIn
 End Class
 
 ' Answers what a test's path opens modally: a message box is recorded in Messages and closed; a form
-' of a type given to Answer is handed, once, to the action given for it.
+' of a type given to Answer is handed, once, to the action given for it. A background timer looks at
+' the open forms and acts on each through its own thread, whichever thread the test runs on.
 Public Class DialogDriver
     Implements IDisposable
 
     Public ReadOnly Messages As New List(Of String)
     Private ReadOnly mobjActions As New Dictionary(Of Type, Action(Of Form))
     Private ReadOnly mobjDone As New HashSet(Of Form)
-    Private WithEvents mobjTimer As New Timer With {.Interval = 50}
+    Private ReadOnly mobjTimer As Threading.Timer
 
     Public Sub New()
-        mobjTimer.Start()
+        mobjTimer = New Threading.Timer(AddressOf TimerTick, Nothing, 50, 50)
     End Sub
 
     Public Sub Answer(Of T As Form)(ByVal objAction As Action(Of T))
-        mobjActions(GetType(T)) = Sub(f) objAction(CType(f, T))
+        SyncLock mobjActions
+            mobjActions(GetType(T)) = Sub(f) objAction(CType(f, T))
+        End SyncLock
     End Sub
 
-    Private Sub TimerTick(ByVal sender As Object, ByVal e As EventArgs) Handles mobjTimer.Tick
-        For Each objForm As Form In New List(Of Form)(Application.OpenForms.Cast(Of Form)())
-            If Not objForm.Visible OrElse mobjDone.Contains(objForm) Then Continue For
-            If objForm.GetType().Name = "MessageBoxForm" Then
-                Messages.Add(CStr(objForm.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(objForm)))
-                mobjDone.Add(objForm)
-                objForm.Close()
-            ElseIf mobjActions.ContainsKey(objForm.GetType()) Then
-                mobjDone.Add(objForm)
-                mobjActions(objForm.GetType())(objForm)
-            End If
-        Next
+    Private Sub TimerTick(ByVal objState As Object)
+        Dim objForms As List(Of Form)
+        Try
+            objForms = New List(Of Form)(Application.OpenForms.Cast(Of Form)())
+        Catch
+            Return
+        End Try
+        SyncLock mobjActions
+            For Each objForm As Form In objForms
+                If Not objForm.Visible OrElse Not objForm.IsHandleCreated OrElse mobjDone.Contains(objForm) Then Continue For
+                Dim f As Form = objForm
+                If f.GetType().Name = "MessageBoxForm" Then
+                    mobjDone.Add(f)
+                    f.BeginInvoke(Sub()
+                                      SyncLock Messages
+                                          Messages.Add(CStr(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)))
+                                      End SyncLock
+                                      f.Close()
+                                  End Sub)
+                ElseIf mobjActions.ContainsKey(f.GetType()) Then
+                    mobjDone.Add(f)
+                    Dim objAction As Action(Of Form) = mobjActions(f.GetType())
+                    f.BeginInvoke(Sub() objAction(f))
+                End If
+            Next
+        End SyncLock
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

@@ -1,25 +1,62 @@
-' Job J8: the Outlook import dialog lists the contacts of the Outlook stand-in's contacts file.
+' Job J8: the Outlook import dialog lists the contacts of the Outlook stand-in's contacts file, and
+' Import Selected creates a person and a user for each, unless an e-mail address is already known.
 Imports System.IO
+Imports BeldeBex
 
 Public Class OutlookImportTests
+    Inherits JobFixture
+
+    Private ReadOnly mstrContacts As String = Path.GetTempFileName()
+
+    Public Sub New()
+        File.WriteAllText(mstrContacts, "FirstName,LastName,Email1Address" & vbLf & "Ada,Lovelace,ada@example.org" & vbLf & "Alan,Turing,alan@example.org" & vbLf & "Jon,Smith,john@example.org" & vbLf)
+        Environment.SetEnvironmentVariable("OUTLOOK_CONTACTS_FILE", mstrContacts)
+    End Sub
 
     <Fact>
     Public Sub PopulateDataListsEachContactOfTheContactsFile()
-        Dim strFile As String = Path.GetTempFileName()
-        File.WriteAllText(strFile, "FirstName,LastName,Email1Address" & vbLf & "Ada,Lovelace,ada@example.org" & vbLf & "Alan,Turing,alan@example.org" & vbLf & "Grace,Hopper,grace@example.org" & vbLf)
-        Environment.SetEnvironmentVariable("OUTLOOK_CONTACTS_FILE", strFile)
-        Try
-            Using frmImport As New BeldeBex.frmVelvidexUserOutlookImport()
-                frmImport.PopulateData()
-                Dim lvw As ListView = frmImport.lvwContactsSelect
-                Assert.Equal(3, lvw.Items.Count)
-                Assert.Equal({"Lovelace", "Ada", "ada@example.org"}, {lvw.Items(0).SubItems(1).Text, lvw.Items(0).SubItems(2).Text, lvw.Items(0).SubItems(4).Text})
-                Assert.Equal({"Hopper", "Grace", "grace@example.org"}, {lvw.Items(2).SubItems(1).Text, lvw.Items(2).SubItems(2).Text, lvw.Items(2).SubItems(4).Text})
-            End Using
-        Finally
-            Environment.SetEnvironmentVariable("OUTLOOK_CONTACTS_FILE", Nothing)
-            File.Delete(strFile)
-        End Try
+        Using frmImport As New frmVelvidexUserOutlookImport()
+            frmImport.PopulateData()
+            Dim lvw As ListView = frmImport.lvwContactsSelect
+            Assert.Equal(3, lvw.Items.Count)
+            Assert.Equal({"Lovelace", "Ada", "ada@example.org"}, {lvw.Items(0).SubItems(1).Text, lvw.Items(0).SubItems(2).Text, lvw.Items(0).SubItems(4).Text})
+            Assert.Equal({"Smith", "Jon", "john@example.org"}, {lvw.Items(2).SubItems(1).Text, lvw.Items(2).SubItems(2).Text, lvw.Items(2).SubItems(4).Text})
+        End Using
+    End Sub
+
+    Private Sub Import(ByVal ParamArray intChecked() As Integer)
+        Dialogs.Answer(Of frmVelvidexUserOutlookImport)(Sub(f)
+                                                            For Each i As Integer In intChecked
+                                                                f.lvwContactsSelect.Items(i).Checked = True
+                                                            Next
+                                                            f.btnImportSelected.PerformClick()
+                                                            f.Close()
+                                                        End Sub)
+        Using frm As New frmVelvidexUserMaintenance()
+            frm.mnuImport.PerformClick()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ImportSelectedCreatesAPersonAndAUserForEachContact()
+        Import(0, 1)
+        Assert.Equal({"2 Outlook contacts successfully imported into welleRio."}, Dialogs.Messages)
+        Assert.Equal(5, Rows("SELECT mntUserId FROM mntUser WHERE mntUserName = 'AdaLovelace'"))
+        Assert.Equal(6, Rows("SELECT mntUserId FROM mntUser u JOIN mntPersonnel p ON u.mntUserId = p.mntPersonId WHERE p.mntPersonEmail = 'alan@example.org'"))
+        Assert.Equal(6, Rows("SELECT COUNT(*) FROM mntPersonnel"))
+    End Sub
+
+    <Fact>
+    Public Sub ImportRefusesAContactWhoseEmailIsAlreadyKnown()
+        Import(1, 2)
+        Assert.StartsWith("A personnel record for contact with email address 'john@example.org'", Dialogs.Messages.Single())
+        Assert.Equal(4, Rows("SELECT COUNT(*) FROM mntPersonnel"))
+    End Sub
+
+    Public Overrides Sub Dispose()
+        Environment.SetEnvironmentVariable("OUTLOOK_CONTACTS_FILE", Nothing)
+        File.Delete(mstrContacts)
+        MyBase.Dispose()
     End Sub
 
 End Class
