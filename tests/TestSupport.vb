@@ -1,11 +1,6 @@
 ' Helpers shared by the VB test projects (linked into each): the SQL Server stand-in of stubs/SqlServer
 ' started on a free loopback port with a new data file, and a driver that answers the modal dialogs and
 ' message boxes that a test's path opens.
-Imports System.Collections.Generic
-Imports System.Data.SqlClient
-Imports System.IO
-Imports System.Net
-Imports System.Net.Sockets
 
 Public Class SqlStandIn
     Implements IDisposable
@@ -41,9 +36,9 @@ Public Class SqlStandIn
 
     ' Runs SQL on the stand-in and returns the first column of the first row (or Nothing).
     Public Function Scalar(ByVal strSQL As String) As Object
-        Using cn As New SqlConnection(ConnectionString)
+        Using cn As New System.Data.SqlClient.SqlConnection(ConnectionString)
             cn.Open()
-            Using cmd As New SqlCommand(strSQL, cn)
+            Using cmd As New System.Data.SqlClient.SqlCommand(strSQL, cn)
                 Dim objValue As Object = cmd.ExecuteScalar()
                 Return If(IsDBNull(objValue), Nothing, objValue)
             End Using

@@ -1,8 +1,5 @@
 ' Starts the SQL Server stand-in with test users, persons and an organisation structure, then sets the
 ' globals that start-up sets behind the licence check, as Sub Main leaves them.
-Imports System.Reflection
-Imports System.Runtime.InteropServices
-Imports BeldeBex
 
 Public MustInherit Class JobFixture
     Implements IDisposable

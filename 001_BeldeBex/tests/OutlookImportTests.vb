@@ -1,7 +1,5 @@
 ' Job J8: the Outlook import dialog lists the contacts of the Outlook stand-in's contacts file, and
 ' Import Selected creates a person and a user for each, unless an e-mail address is already known.
-Imports System.IO
-Imports BeldeBex
 
 Public Class OutlookImportTests
     Inherits JobFixture

@@ -1,5 +1,4 @@
 ' Jobs J6 and J7: selecting a personnel record for a user, and adding or editing personnel.
-Imports BeldeBex
 
 Public Class PersonnelTests
     Inherits JobFixture

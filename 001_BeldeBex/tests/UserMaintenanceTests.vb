@@ -1,6 +1,5 @@
 ' Jobs J1 to J5, J9 and J10 of User Maintenance, through the forms' own handlers, and the rules of
 ' start-up that they rest on (J0).
-Imports BeldeBex
 
 Public Class UserMaintenanceTests
     Inherits JobFixture
