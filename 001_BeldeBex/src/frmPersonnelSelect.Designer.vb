@@ -119,7 +119,6 @@ Partial Class frmPersonnelSelect
         'frmPersonnelSelect
         '
         Me.AutoScaleBaseSize = New System.Drawing.Size(5, 13)
-        Me.ClientSize = New System.Drawing.Size(560, 358)
         Me.ControlBox = False
         Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.btnPersonnelEdit, Me.btnPersonnelAdd, Me.lvwPersonnelSelect, Me.btnCancel, Me.btnOK})
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
@@ -127,6 +126,7 @@ Partial Class frmPersonnelSelect
         Me.ShowInTaskbar = False
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
         Me.Text = "Personnel Select"
+        Me.ClientSize = New System.Drawing.Size(560, 358)
         Me.ResumeLayout(False)
 
     End Sub

@@ -174,6 +174,7 @@ Err_1:
 
     Private Sub btnPersonnelLinkClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnPersonnelLink.Click
         Dim frm As New frmPersonnelSelect
+        Dim objPerson As New Person(mbAccessDatabase, mstrConn)
 
         On Error GoTo Err_1
 
@@ -183,6 +184,9 @@ Err_1:
                 mintUserId = .PersonnelId
                 txtUserId.Text = mintUserId.ToString
                 txtPersonnelName.Text = .PersonnelName.ToString
+                objPerson.Retrieve(mintUserId, False)
+                txtSurname.Text = objPerson.PersonSurname
+                txtForenames.Text = objPerson.PersonForenames
             End If
         End With
 

@@ -160,7 +160,6 @@ Partial Class frmVelvidexUserOutlookImport
         'frmVelvidexUserOutlookImport
         '
         Me.AutoScaleBaseSize = New System.Drawing.Size(5, 13)
-        Me.ClientSize = New System.Drawing.Size(706, 432)
         Me.ControlBox = False
         Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.TreeView1, Me.btnImportSelected, Me.lvwContactsSelect, Me.btnCancel})
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
@@ -168,6 +167,7 @@ Partial Class frmVelvidexUserOutlookImport
         Me.ShowInTaskbar = False
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Me.Text = "Outlook Import"
+        Me.ClientSize = New System.Drawing.Size(706, 432)
         Me.ResumeLayout(False)
 
     End Sub

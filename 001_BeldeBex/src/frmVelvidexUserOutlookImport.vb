@@ -191,7 +191,7 @@ PopulateData_Error:
         End If
 
         ' Check if there are enough licenses available for the selected users
-        If intUsersSelected + mintCurrentUsers > mintLicenceUsers + 1 Then
+        If mintLicenceUsers <> 0 And intUsersSelected + mintCurrentUsers > mintLicenceUsers + 1 Then
             strErrorReason = "Cannot import new user(s) as this will exceed your current user license quota."
             strErrorReason = strErrorReason & ControlChars.NewLine & "Current license covers " & mintLicenceUsers.ToString & " active users."
             MsgBox(strErrorReason, MsgBoxStyle.Exclamation + MsgBoxStyle.OKOnly, mstrMessageCaption)

@@ -36,7 +36,19 @@ Public Class OutlookImportTests
     End Sub
 
     <Fact>
+    Public Sub BothDialogsShowTheirBottomButtonsWhole()
+        Using frmSelect As New frmPersonnelSelect(), frmImport As New frmVelvidexUserOutlookImport()
+            frmSelect.Show()
+            frmImport.Show()
+            Assert.InRange(frmSelect.btnOK.Bottom, 0, frmSelect.ClientSize.Height)
+            Assert.InRange(frmImport.btnImportSelected.Bottom, 0, frmImport.ClientSize.Height)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ImportSelectedCreatesAPersonAndAUserForEachContact()
+        ' A licence figure of 0 skips the quota check.
+        Velvidex.mintLicenceUsers = 0
         Import(0, 1)
         Assert.Equal({"2 Outlook contacts successfully imported into welleRio."}, Dialogs.Messages)
         Assert.Equal(5, Rows("SELECT mntUserId FROM mntUser WHERE mntUserName = 'AdaLovelace'"))

@@ -95,6 +95,7 @@ Public Class UserMaintenanceTests
             frm.mnuNew.PerformClick()
             Assert.Equal("zyoung", frm.lvwUserSelect.Items(3).Text)
             Assert.Equal("4", frm.lvwUserSelect.Items(3).Tag)
+            Assert.Equal({"Young", "Zoe"}, {frm.lvwUserSelect.Items(3).SubItems(1).Text, frm.lvwUserSelect.Items(3).SubItems(2).Text})
         End Using
         Assert.Equal("zyoung", Database.Scalar("SELECT mntUserName FROM mntUser WHERE mntUserId = 4"))
         Assert.Equal(1, Rows("SELECT mntUserAccess FROM mntUser WHERE mntUserId = 4"))
