@@ -101,6 +101,7 @@ PROC_ERR:
                 ElseIf objItem.DocumentModified Then
                     '' Check for updates
                     For Each objRow In objDS.Tables(0).Rows
+                        If objRow.RowState = DataRowState.Deleted Then Continue For
                         If objRow("mtgDocumentId") = objItem.DocumentId Then
                             bAddNewRecord = True
                             Exit For

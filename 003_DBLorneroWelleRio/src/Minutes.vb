@@ -168,6 +168,7 @@ Err_Handler:
 
 				ElseIf objThisRecord.MeetingModified Then
 					For Each dr In ds.Tables(0).Rows
+						If dr.RowState = DataRowState.Deleted Then Continue For
 						If dr("mtgMeetingId") = objThisRecord.MeetingId Then
 							blnUpdateRec = True
 							Exit For
@@ -329,6 +330,7 @@ Err_Handler:
 
 				ElseIf drCurrent.RowState = DataRowState.Modified Then
 					For Each dr In ds.Tables(0).Rows
+						If dr.RowState = DataRowState.Deleted Then Continue For
 						If drCurrent("mtgAttendeeId") = dr("mtgAttendeeId") Then
 							blnUpdateRec = True
 							Exit For

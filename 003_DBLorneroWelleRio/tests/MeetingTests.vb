@@ -92,6 +92,52 @@ Public Class MeetingTests
     End Sub
 
     <Fact>
+    Public Sub DeleteOneItemAndModifyTheNextInOneSave()
+        Dim intSeq As Integer = AddSequence()
+        Dim objAdd As New MeetingSequence(False, Conn)
+        Assert.True(objAdd.Retrieve(intSeq, True))
+        objAdd.Documents.Add(NewDocument(intSeq, 2, "Minutes pack"), "2")
+        Assert.True(objAdd.DocumentsUpdate())
+
+        ' In each table the deleted row comes before the modified one.
+        Dim objSeq As New MeetingSequence(False, Conn)
+        Assert.True(objSeq.Retrieve(intSeq, True))
+        CType(objSeq.Minutes("1"), Minute).MeetingDeleted = True
+        With CType(objSeq.Minutes("2"), Minute)
+            .MeetingNotes = "Edited"
+            .MeetingModified = True
+        End With
+        CType(objSeq.Documents("1"), Document).DocumentDeleted = True
+        With CType(objSeq.Documents("2"), Document)
+            .DocumentVersion = "2"
+            .DocumentModified = True
+        End With
+        Assert.True(objSeq.MinutesUpdate())
+        Assert.True(objSeq.DocumentsUpdate())
+        Assert.Equal("Edited", Db.Scalar("SELECT mtgMeetingNotes FROM mtgMeetingMinutes WHERE mtgMeetingId = 2"))
+        Assert.Equal(1, Count("mtgMeetingMinutes"))
+        Assert.Equal("2", Db.Scalar("SELECT mtgDocumentVersion FROM mtgMeetingDocument WHERE mtgDocumentId = 2"))
+        Assert.Equal(1, Count("mtgMeetingDocument"))
+
+        Dim dtAttendees As New DataTable
+        For Each strColumn As String In {"mtgAttendeeId", "mtgAttendeeAttended", "mtgAttendeeApologyReceived", "mtgAttendeeAbsent", "mtgAttendeeCopy"}
+            dtAttendees.Columns.Add(strColumn, GetType(Integer))
+        Next
+        For Each intAttendee As Integer In {11, 12, 13}
+            dtAttendees.Rows.Add(intAttendee, 1, 0, 0, 0)
+        Next
+        Assert.True(New Minutes().UpdateAttendeeData(2, 1, dtAttendees))
+        dtAttendees.AcceptChanges()
+        dtAttendees.Rows.RemoveAt(2)
+        dtAttendees.Rows.RemoveAt(0)
+        dtAttendees.Rows(0)("mtgAttendeeCopy") = 1
+        Assert.True(New Minutes().UpdateAttendeeData(2, 1, dtAttendees))
+        Assert.Equal(1, Count("mtgMeetingAttendee WHERE mtgAttendeeId = 12 AND mtgAttendeeCopy = 1"))
+        Assert.Equal(1, Count("mtgMeetingAttendee"))
+        AssertNoMessages()
+    End Sub
+
+    <Fact>
     Public Sub AttendeesAndActionUpdatesFollowTheirTables()
         Dim intSeq As Integer = AddSequence()
 
