@@ -132,12 +132,12 @@ Public Class EvvaRel
         End If
 
         '入力されたvalueがMAX値を超えている場合はMAX値をセット
-        If Val(strDisplay) > System.Convert.ToDouble(mdecMaxValue) Then
+        If Val(Replace(strDisplay, ",", "")) > System.Convert.ToDouble(mdecMaxValue) Then
             strDisplay = mdecMaxValue.ToString()
         End If
 
         '入力されたvalueがMin値に満たない場合はMin値をセット
-        If Val(strDisplay) < System.Convert.ToDouble(mdecMinValue) Then
+        If Val(Replace(strDisplay, ",", "")) < System.Convert.ToDouble(mdecMinValue) Then
             strDisplay = mdecMinValue.ToString()
         End If
 

@@ -77,6 +77,10 @@ Public Class EvvaRelTests
             box.MinValue = 10
             Assert.Equal("100", box.Validated("250"))
             Assert.Equal("10", box.Validated("3"))
+            box.ThousandSeparator = True
+            box.MaxValue = 5000
+            Assert.Equal("5,000", box.Validated("9,999"))
+            Assert.Equal("1,000", box.Validated("1,000"))
         End Using
     End Sub
 
