@@ -18,6 +18,15 @@ Public Class MeetingTests
                                   .DocumentVersion = "1", .DocumentModifiedBy = 1, .DocumentAdded = True}
     End Function
 
+    ' The attendee table a caller hands to Minutes.UpdateAttendeeData.
+    Private Shared Function NewAttendeeTable() As DataTable
+        Dim dtAttendees As New DataTable
+        For Each strColumn As String In {"mtgAttendeeId", "mtgAttendeeAttended", "mtgAttendeeApologyReceived", "mtgAttendeeAbsent", "mtgAttendeeCopy"}
+            dtAttendees.Columns.Add(strColumn, GetType(Integer))
+        Next
+        Return dtAttendees
+    End Function
+
     ' Adds a sequence with two minutes, three actions and a document through MeetingSequence.
     Private Function AddSequence() As Integer
         Dim objSeq As New MeetingSequence(False, Conn) With {.MeetingTitle = "Board", .MeetingLevelId = 2, .MeetingSequenceModifiedBy = 1}
@@ -119,10 +128,7 @@ Public Class MeetingTests
         Assert.Equal("2", Db.Scalar("SELECT mtgDocumentVersion FROM mtgMeetingDocument WHERE mtgDocumentId = 2"))
         Assert.Equal(1, Count("mtgMeetingDocument"))
 
-        Dim dtAttendees As New DataTable
-        For Each strColumn As String In {"mtgAttendeeId", "mtgAttendeeAttended", "mtgAttendeeApologyReceived", "mtgAttendeeAbsent", "mtgAttendeeCopy"}
-            dtAttendees.Columns.Add(strColumn, GetType(Integer))
-        Next
+        Dim dtAttendees As DataTable = NewAttendeeTable()
         For Each intAttendee As Integer In {11, 12, 13}
             dtAttendees.Rows.Add(intAttendee, 1, 0, 0, 0)
         Next
@@ -141,10 +147,7 @@ Public Class MeetingTests
     Public Sub AttendeesAndActionUpdatesFollowTheirTables()
         Dim intSeq As Integer = AddSequence()
 
-        Dim dtAttendees As New DataTable
-        For Each strColumn As String In {"mtgAttendeeId", "mtgAttendeeAttended", "mtgAttendeeApologyReceived", "mtgAttendeeAbsent", "mtgAttendeeCopy"}
-            dtAttendees.Columns.Add(strColumn, GetType(Integer))
-        Next
+        Dim dtAttendees As DataTable = NewAttendeeTable()
         dtAttendees.Rows.Add(5, 1, 0, 0, 0)
         dtAttendees.Rows.Add(6, 0, 1, 0, 0)
         Assert.True(New Minutes().UpdateAttendeeData(1, 1, dtAttendees))
