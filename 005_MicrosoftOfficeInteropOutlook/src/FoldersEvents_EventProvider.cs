@@ -69,9 +69,9 @@ namespace Microsoft.Office.Interop.Outlook
                     System.Threading.Monitor.Enter(this);
                     try
                     {
-                        // Assumes at least one add has run; before that, or after the last sink
-                        // was removed, the list is null and Count would throw.
-                        int intIndex = m_aEventSinkHelpers.Count;
+                        // Before the first add, or after the last sink was removed, the list is
+                        // null and counts as empty.
+                        int intIndex = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                         int intCounter = 0;
                         if(0<intIndex)
                         {
@@ -142,7 +142,7 @@ namespace Microsoft.Office.Interop.Outlook
                     {
                         // Same rules as FolderRemove; only sinks holding a FolderChange delegate
                         // can match.
-                        int intIndex = m_aEventSinkHelpers.Count;
+                        int intIndex = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                         int intCounter = 0;
                         if(0<intIndex)
                         {
@@ -207,7 +207,7 @@ namespace Microsoft.Office.Interop.Outlook
                     {
                         // Same rules as FolderRemove; only sinks holding a FolderAdd delegate can
                         // match.
-                        int intIndex = m_aEventSinkHelpers.Count;
+                        int intIndex = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                         int intCounter = 0;
                         if(0<intIndex)
                         {

@@ -108,7 +108,7 @@ namespace Microsoft.Office.Interop.Outlook
 				{
 					// The count is captured before removal so that "Cnt <= 1" below means the list
 					// held only this sink.
-					int Cnt = m_aEventSinkHelpers.Count;
+					int Cnt = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
 
 					for (int i = 0; i < Cnt; i++)
 					{
@@ -166,7 +166,7 @@ namespace Microsoft.Office.Interop.Outlook
 			{
 				lock (this)
 				{
-					int Cnt = m_aEventSinkHelpers.Count;
+					int Cnt = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
 
 					for (int i = 0; i < Cnt; i++)
 					{
@@ -305,7 +305,7 @@ namespace Microsoft.Office.Interop.Outlook
 				{
 					// The count is taken before removal, so a value of 1 means this was the only
 					// registered sink.
-					int Cnt = m_aEventSinkHelpers.Count;
+					int Cnt = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
 
 					for (int i = 0; i < Cnt; i++)
 					{
@@ -356,7 +356,7 @@ namespace Microsoft.Office.Interop.Outlook
 			{
 				lock (this)
 				{
-					int Cnt = m_aEventSinkHelpers.Count;
+					int Cnt = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
 
 					for (int i = 0; i < Cnt; i++)
 					{
@@ -516,7 +516,7 @@ namespace Microsoft.Office.Interop.Outlook
 				{
 					// Snapshot of the count before removal. It decides whether the connection
 					// point is released.
-					int Cnt = m_aEventSinkHelpers.Count;
+					int Cnt = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
 
 					for (int i = 0; i < Cnt; i++)
 					{
@@ -568,7 +568,7 @@ namespace Microsoft.Office.Interop.Outlook
 			{
 				lock (this)
 				{
-					int Cnt = m_aEventSinkHelpers.Count;
+					int Cnt = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
 
 					for (int i = 0; i < Cnt; i++)
 					{
@@ -618,7 +618,7 @@ namespace Microsoft.Office.Interop.Outlook
 			{
 				lock (this)
 				{
-					int Cnt = m_aEventSinkHelpers.Count;
+					int Cnt = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
 
 					for (int i = 0; i < Cnt; i++)
 					{
@@ -668,7 +668,7 @@ namespace Microsoft.Office.Interop.Outlook
 			{
 				lock (this)
 				{
-					int Cnt = m_aEventSinkHelpers.Count;
+					int Cnt = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
 
 					for (int i = 0; i < Cnt; i++)
 					{
@@ -718,7 +718,7 @@ namespace Microsoft.Office.Interop.Outlook
 			{
 				lock (this)
 				{
-					int Cnt = m_aEventSinkHelpers.Count;
+					int Cnt = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
 
 					for (int i = 0; i < Cnt; i++)
 					{

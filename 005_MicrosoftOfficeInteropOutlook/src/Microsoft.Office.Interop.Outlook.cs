@@ -66,7 +66,7 @@ namespace Microsoft.Office.Interop.Outlook
 			{
 				// Count is read once. The loop breaks right after its single RemoveAt, so the
 				// shifted indices are never read.
-				int count = m_aEventSinkHelpers.Count;
+				int count = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
 				for (int index = 0; index < count; index++)
 				{
 					Microsoft.Office.Interop.Outlook.ExplorerEvents_SinkHelper SinkHelper = (Microsoft.Office.Interop.Outlook.ExplorerEvents_SinkHelper) m_aEventSinkHelpers[index];
@@ -129,7 +129,7 @@ namespace Microsoft.Office.Interop.Outlook
 			System.Threading.Monitor.Enter (this);
 			try
 			{
-				int count = m_aEventSinkHelpers.Count;
+				int count = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
 				for (int index = 0; index < count; index++)
 				{
 					Microsoft.Office.Interop.Outlook.ExplorerEvents_SinkHelper SinkHelper = (Microsoft.Office.Interop.Outlook.ExplorerEvents_SinkHelper) m_aEventSinkHelpers[index];
@@ -177,7 +177,7 @@ namespace Microsoft.Office.Interop.Outlook
 			System.Threading.Monitor.Enter (this);
 			try
 			{
-				int count = m_aEventSinkHelpers.Count;
+				int count = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
 				for (int index = 0; index < count; index++)
 				{
 					Microsoft.Office.Interop.Outlook.ExplorerEvents_SinkHelper SinkHelper = (Microsoft.Office.Interop.Outlook.ExplorerEvents_SinkHelper) m_aEventSinkHelpers[index];
@@ -225,7 +225,7 @@ namespace Microsoft.Office.Interop.Outlook
 			System.Threading.Monitor.Enter (this);
 			try
 			{
-				int count = m_aEventSinkHelpers.Count;
+				int count = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
 				for (int index = 0; index < count; index++)
 				{
 					Microsoft.Office.Interop.Outlook.ExplorerEvents_SinkHelper SinkHelper = (Microsoft.Office.Interop.Outlook.ExplorerEvents_SinkHelper) m_aEventSinkHelpers[index];
@@ -273,7 +273,7 @@ namespace Microsoft.Office.Interop.Outlook
 			System.Threading.Monitor.Enter (this);
 			try
 			{
-				int count = m_aEventSinkHelpers.Count;
+				int count = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
 				for (int index = 0; index < count; index++)
 				{
 					Microsoft.Office.Interop.Outlook.ExplorerEvents_SinkHelper SinkHelper = (Microsoft.Office.Interop.Outlook.ExplorerEvents_SinkHelper) m_aEventSinkHelpers[index];
@@ -321,7 +321,7 @@ namespace Microsoft.Office.Interop.Outlook
 			System.Threading.Monitor.Enter (this);
 			try
 			{
-				int count = m_aEventSinkHelpers.Count;
+				int count = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
 				for (int index = 0; index < count; index++)
 				{
 					Microsoft.Office.Interop.Outlook.ExplorerEvents_SinkHelper SinkHelper = (Microsoft.Office.Interop.Outlook.ExplorerEvents_SinkHelper) m_aEventSinkHelpers[index];
@@ -369,7 +369,7 @@ namespace Microsoft.Office.Interop.Outlook
 			System.Threading.Monitor.Enter (this);
 			try
 			{
-				int count = m_aEventSinkHelpers.Count;
+				int count = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
 				for (int index = 0; index < count; index++)
 				{
 					Microsoft.Office.Interop.Outlook.ExplorerEvents_SinkHelper SinkHelper = (Microsoft.Office.Interop.Outlook.ExplorerEvents_SinkHelper) m_aEventSinkHelpers[index];
@@ -417,7 +417,7 @@ namespace Microsoft.Office.Interop.Outlook
 			System.Threading.Monitor.Enter (this);
 			try
 			{
-				int count = m_aEventSinkHelpers.Count;
+				int count = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
 				for (int index = 0; index < count; index++)
 				{
 					Microsoft.Office.Interop.Outlook.ExplorerEvents_SinkHelper SinkHelper = (Microsoft.Office.Interop.Outlook.ExplorerEvents_SinkHelper) m_aEventSinkHelpers[index];
@@ -541,7 +541,7 @@ namespace Microsoft.Office.Interop.Outlook
 			System.Threading.Monitor.Enter (this);
 			try
 			{
-				int count = m_aEventSinkHelpers.Count;
+				int count = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
 				for (int index = 0; index < count; index++)
 				{
 					Microsoft.Office.Interop.Outlook.MAPIFolderEvents_12_SinkHelper SinkHelper = (Microsoft.Office.Interop.Outlook.MAPIFolderEvents_12_SinkHelper) m_aEventSinkHelpers[index];
@@ -593,7 +593,7 @@ namespace Microsoft.Office.Interop.Outlook
 			System.Threading.Monitor.Enter (this);
 			try
 			{
-				int count = m_aEventSinkHelpers.Count;
+				int count = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
 				for (int index = 0; index < count; index++)
 				{
 					Microsoft.Office.Interop.Outlook.MAPIFolderEvents_12_SinkHelper SinkHelper = (Microsoft.Office.Interop.Outlook.MAPIFolderEvents_12_SinkHelper) m_aEventSinkHelpers[index];

@@ -82,8 +82,8 @@ namespace Microsoft.Office.Interop.Outlook
             lock (this)
             {
                 // Count is taken before the removal; it is 1 only when this handler was the last
-                // sink. This throws if nothing was ever added, because the list is still null.
-                int count = m_aEventSinkHelpers.Count;
+                // sink. A list still null (nothing added) counts as empty.
+                int count = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                 for (int index = 0; index < count; ++index)
                 {
                     Microsoft.Office.Interop.Outlook.NavigationPaneEvents_12_SinkHelper sinkHelper = (Microsoft.Office.Interop.Outlook.NavigationPaneEvents_12_SinkHelper)m_aEventSinkHelpers[index];

@@ -69,7 +69,7 @@ namespace Microsoft.Office.Interop.Outlook
             {
                 // The count is read before RemoveAt, so count == 1 below means this removal
                 // emptied the list.
-                int count = m_aEventSinkHelpers.Count;
+                int count = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                 for (int index = 0; index < count; ++index)
                 {
                     OutlookBarShortcutsEvents_SinkHelper sinkHelper = (OutlookBarShortcutsEvents_SinkHelper)m_aEventSinkHelpers[index];
@@ -115,9 +115,9 @@ namespace Microsoft.Office.Interop.Outlook
         {
             lock (this)
             {
-                // This reads Count before any null check, so a remove with no handler ever added,
-                // or after the last one is gone, throws because the list is null.
-                int count = m_aEventSinkHelpers.Count;
+                // With no handler ever added, or after the last one is gone, the list is null and
+                // counts as empty, so the remove does nothing.
+                int count = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                 for (int index = 0; index < count; ++index)
                 {
                     OutlookBarShortcutsEvents_SinkHelper sinkHelper = (OutlookBarShortcutsEvents_SinkHelper)m_aEventSinkHelpers[index];
@@ -161,7 +161,7 @@ namespace Microsoft.Office.Interop.Outlook
             {
                 // The same pattern as the other remove methods: first match only, and the
                 // connection point is released once the list is empty.
-                int count = m_aEventSinkHelpers.Count;
+                int count = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                 for (int index = 0; index < count; ++index)
                 {
                     OutlookBarShortcutsEvents_SinkHelper sinkHelper = (OutlookBarShortcutsEvents_SinkHelper)m_aEventSinkHelpers[index];

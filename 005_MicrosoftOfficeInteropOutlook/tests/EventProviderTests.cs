@@ -73,5 +73,25 @@ namespace Microsoft.Office.Interop.Outlook.Tests
             // Other events reach this sink too and are dropped: it holds no delegate for them.
             ((ExplorerEvents)sink).Close();
         }
+
+        private static T Provider<T>()
+        {
+            Type provider = typeof(T).GetCustomAttribute<ComEventInterfaceAttribute>().EventProvider;
+            return (T)Activator.CreateInstance(provider, new Container());
+        }
+
+        [Fact]
+        public void RemovingAHandlerBeforeAnyAddDoesNothing()
+        {
+            Provider<FoldersEvents_Event>().FolderRemove -= null;
+            Provider<FoldersEvents_Event>().FolderChange -= null;
+            Provider<FoldersEvents_Event>().FolderAdd -= null;
+            Provider<NameSpaceEvents_Event>().AutoDiscoverComplete -= null;
+            Provider<FormRegionEvents_Event>().Expanded -= null;
+            Provider<OlkLabelEvents_Event>().Click -= null;
+            Provider<NavigationPaneEvents_12_Event>().remove_ModuleSwitch(null);
+            Provider<OutlookBarShortcutsEvents_Event>().remove_BeforeShortcutAdd(null);
+            Provider<ExplorerEvents_Event>().remove_Close(null);
+        }
     }
 }
