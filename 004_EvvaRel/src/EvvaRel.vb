@@ -182,7 +182,7 @@ Public Class EvvaRel
             Next intLoop
         End If
 
-        decVal = CDec(strDisplay)
+        decVal = CDec(Val(Replace(strDisplay, ",", "")))
         strConvert = Format(decVal, strFormat)
 
         ' When the formatted text exceeds MaxLength (5 by default), the unformatted value is

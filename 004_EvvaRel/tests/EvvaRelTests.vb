@@ -99,6 +99,8 @@ Public Class EvvaRelTests
             box.MaxValue = 100000
             Assert.Equal("1.50", box.Validated("1.5"))
             Assert.Equal("123", box.Validated("123"))
+            Assert.Equal("0.00", box.Validated("-"))
+            Assert.Equal("0.00", box.Validated("."))
             box.ThousandSeparator = True
             box.MaxLength = 10
             Assert.Equal("1,234.50", box.Validated("1234.5"))
