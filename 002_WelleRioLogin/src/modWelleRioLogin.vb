@@ -75,7 +75,7 @@ Module modWelleRioLogin
         mstrApplication = mstrApplication & ".exe"
 
         Try
-            Shell(mstrApplication & " /user=" & mstrUserId & " /pwd=" & mstrPassword, vbNormalFocus)
+            Process.Start(mstrApplication, "/user=" & mstrUserId & " ""/pwd=" & mstrPassword & """")
         Catch
             MsgBox("Application incorrectly configured.", vbCritical, mstrMessageCaption)
         End Try
@@ -180,7 +180,7 @@ Module modWelleRioLogin
 
                         Else
                             bPassword = True
-                            bDetailsCorrect = True
+                            bDetailsCorrect = False
 
                         End If
 

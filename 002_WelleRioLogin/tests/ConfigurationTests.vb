@@ -27,7 +27,7 @@ Public Class ConfigurationTests
     End Sub
 
     ' Runs a test and then puts back the settings file of the bin folder.
-    Private Sub KeepingSettingsFile(ByVal objTest As Action)
+    Friend Sub KeepingSettingsFile(ByVal objTest As Action)
         Dim bytSaved As Byte() = If(File.Exists(mstrSettings), File.ReadAllBytes(mstrSettings), Nothing)
         Try
             objTest()

@@ -1,4 +1,4 @@
-' L3: the login form and the user check that Sub Main runs before it Shells the main application.
+' L3: the login form and the user check that Sub Main runs before it starts the main application.
 Public Class LoginTests
 
     ' Calls one of the module's private functions, as Sub Main does.
@@ -56,6 +56,43 @@ Public Class LoginTests
             Assert.Equal("admin", mstrUserName)
             Assert.Equal("welleRio1", mstrPassword)
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub MainStartsTheApplicationWithTheUserIdAndThePasswordEachAsOneArgument()
+        Dim strFolder As String = Path.Combine(Path.GetTempPath(), "welleRio-main-" & Guid.NewGuid().ToString("N"))
+        Dim strArguments As String = Path.Combine(strFolder, "arguments.txt")
+        Directory.CreateDirectory(strFolder)
+        ' The application started is a script that writes one argument a line.
+        File.WriteAllText(Path.Combine(strFolder, "main.exe"), "#!/bin/sh" & vbLf & "printf '%s\n' ""$@"" > """ & strArguments & """" & vbLf)
+        Process.Start("chmod", "+x """ & Path.Combine(strFolder, "main.exe") & """").WaitForExit()
+        Call New ConfigurationTests().KeepingSettingsFile(
+            Sub()
+                Using objSql As New SqlStandIn(), objDriver As New DialogDriver()
+                    objSql.Scalar("INSERT INTO mntUser (mntUserId, mntUserName, mntUserPassword, mntUserDisabled) VALUES (2, 'jbloggs', 'two words', 0)")
+                    mstrApplicationPath = Application.StartupPath & "\"
+                    mstrDatabasePath = "welleRio"
+                    mstrDatabaseProvider = objSql.ConnectionString
+                    Assert.True(SaveNewConfigParameters())
+                    mstrApplication = Path.Combine(strFolder, "main")
+                    objDriver.Answer(Of frmWelleRioLogin)(
+                        Sub(f) f.BeginInvoke(New MethodInvoker(
+                            Sub()
+                                f.txtUsername.Text = "jbloggs"
+                                f.txtPassword.Text = "two words"
+                                f.btnOK.PerformClick()
+                            End Sub)))
+                    Main()
+                    For intWait As Integer = 1 To 100
+                        If File.Exists(strArguments) Then Exit For
+                        Threading.Thread.Sleep(100)
+                    Next
+                    Assert.Equal({"/user=2", "/pwd=two words"}, File.ReadAllLines(strArguments))
+                    Assert.Empty(objDriver.Messages)
+                End Using
+            End Sub)
+        mstrApplication = "Lornero WelleRio"
+        Directory.Delete(strFolder, True)
     End Sub
 
 End Class

@@ -1,5 +1,5 @@
 // Stand-in for the main "Lornero WelleRio" application, which is not in this repository.
-// 002_WelleRioLogin starts it with Shell("Lornero WelleRio.exe /user=<id> /pwd=<password>");
+// 002_WelleRioLogin starts it as "Lornero WelleRio.exe" with the arguments /user=<id> and /pwd=<password>;
 // this program only shows the /user= and /pwd= it was started with.
 using System;
 using System.Windows.Forms;
