@@ -122,11 +122,12 @@ Public Class ListViewItemComparer
                         objListItemY.SubItems(mintcol).Text = objSortNoY
 
                         ' The cells hold the rank only for this comparison. Both get their
-                        ' original text back on the next lines.
+                        ' original text back on the next lines, X last: when an item is compared
+                        ' with itself, strTempY holds the rank and strTempX the text.
                         intReturnVal = Decimal.Compare(CDec(objListItemX.SubItems(mintcol).Text), CDec(objListItemY.SubItems(mintcol).Text))
 
-                        objListItemX.SubItems(mintcol).Text = strTempX
                         objListItemY.SubItems(mintcol).Text = strTempY
+                        objListItemX.SubItems(mintcol).Text = strTempX
 
                     Case 2 ' Low Medium High
                         ' Same scheme as above: "Low" 1, "Medium" 2, "High" 3, and any other first
@@ -159,16 +160,16 @@ Public Class ListViewItemComparer
 
                         intReturnVal = Decimal.Compare(CDec(objListItemX.SubItems(mintcol).Text), CDec(objListItemY.SubItems(mintcol).Text))
 
-                        objListItemX.SubItems(mintcol).Text = strTempX
                         objListItemY.SubItems(mintcol).Text = strTempY
+                        objListItemX.SubItems(mintcol).Text = strTempX
                 End Select
             Else
                 ' Cells compare by value only when both are numeric, so "9" sorts before "10". The
-                ' case-insensitive text order would put "10" first.
+                ' text order would put "10" first.
                 If (IsNumeric(objListItemX.SubItems(mintcol).Text)) And (IsNumeric(objListItemY.SubItems(mintcol).Text)) Then
                     intReturnVal = Decimal.Compare(CDec(objListItemX.SubItems(mintcol).Text), CDec(objListItemY.SubItems(mintcol).Text))
                 Else
-                    intReturnVal = String.Compare(objListItemX.SubItems(mintcol).Text, objListItemY.SubItems(mintcol).Text, True)
+                    intReturnVal = String.Compare(objListItemX.SubItems(mintcol).Text, objListItemY.SubItems(mintcol).Text, mbIgnoreCase)
                 End If
             End If
         End If

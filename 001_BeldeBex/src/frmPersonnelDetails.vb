@@ -27,6 +27,7 @@ Public Class frmPersonnelDetails
 		If mintPersonnelId = 0 Then
 			Person.Clear()
 			Me.Text = "New Personnel Details"
+			Cursor.Current = Cursors.Default
 		Else
 			Person.Retrieve(PersonnelId, False)
 			With Person
@@ -38,6 +39,7 @@ Public Class frmPersonnelDetails
 				Me.txtNotes.Text = .PersonNotes.ToString
 				Me.chkManagement.Checked = .PersonManagement
 				Me.chkExternal.Checked = .PersonExternal
+				Me.chkRetired.Checked = .PersonRetired
 				Me.txtDepartment.Text = .PersonDepartment.ToString
 				Me.txtCompany.Text = .PersonCompany.ToString
 				Me.txtContactOffice.Text = .PersonTelOffice.ToString

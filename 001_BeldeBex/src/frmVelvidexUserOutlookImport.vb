@@ -146,6 +146,7 @@ PopulateData_Error:
         Dim intUsersSelected As Integer
         Dim strErrorReason As String
         Dim intCount As Integer
+        Dim bytPassword(7) As Byte
 
         On Error GoTo ImportSelectedContacts_Error
 
@@ -259,7 +260,9 @@ PopulateData_Error:
 
                     ' Try to update the record
                     With objUser
-                        .UserPassword = "password"
+                        ' Each account gets its own random password until the administrator sets one.
+                        System.Security.Cryptography.RandomNumberGenerator.Create().GetBytes(bytPassword)
+                        .UserPassword = BitConverter.ToString(bytPassword).Replace("-", "")
                         .UserName = strForenames & strSurname
                         .UserDisplayName = strForenames & " " & strSurname
                         .UserAccess = "1"

@@ -54,6 +54,7 @@ Public Class OutlookImportTests
         Assert.Equal(5, Rows("SELECT mntUserId FROM mntUser WHERE mntUserName = 'AdaLovelace'"))
         Assert.Equal(6, Rows("SELECT mntUserId FROM mntUser u JOIN mntPersonnel p ON u.mntUserId = p.mntPersonId WHERE p.mntPersonEmail = 'alan@example.org'"))
         Assert.Equal(6, Rows("SELECT COUNT(*) FROM mntPersonnel"))
+        Assert.Equal(2, Rows("SELECT COUNT(DISTINCT mntUserPassword) FROM mntUser WHERE mntUserId IN (5, 6)"))
     End Sub
 
     <Fact>

@@ -37,12 +37,14 @@ Public Class PersonnelTests
                                                        f.txtDepartment.Text = "Estates"
                                                        f.btnOK.PerformClick()
                                                    End Sub)
+            Database.Scalar("UPDATE mntPersonnel SET mntPersonRetired = 1 WHERE mntPersonId = 5")
             objAdded.Selected = True
             frm.btnPersonnelEdit.PerformClick()
             Assert.Equal("Estates", objAdded.SubItems(1).Text)
         End Using
         Assert.Equal(1234.5D, CDec(Database.Scalar("SELECT mntPersonInternalRate FROM mntPersonnel WHERE mntPersonId = 5")))
         Assert.Equal("Estates", Database.Scalar("SELECT mntPersonDepartment FROM mntPersonnel WHERE mntPersonId = 5"))
+        Assert.Equal(1, Rows("SELECT mntPersonRetired FROM mntPersonnel WHERE mntPersonId = 5"))
         Assert.Equal(1, Rows("SELECT mntPersonModifiedBy FROM mntPersonnel WHERE mntPersonId = 5"))
         Assert.Equal(2, Rows("SELECT COUNT(*) FROM mntAuditTrail WHERE mntAuditTable = 'mntPersonnel' AND mntAuditUserId = 1"))
         Assert.Empty(Dialogs.Messages)

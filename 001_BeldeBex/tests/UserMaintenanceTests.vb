@@ -29,13 +29,17 @@ Public Class UserMaintenanceTests
     End Sub
 
     <Fact>
-    Public Sub ComparerOrdersNumbersAsNumbersDatesAsDatesAndTextIgnoringCase()
+    Public Sub ComparerOrdersNumbersAsNumbersDatesAsDatesAndTextAndLeavesCellsAsTheyWere()
         Dim objA As New ListViewItem({"9", "2024-01-02", "beta"})
         Dim objB As New ListViewItem({"10", "2023-12-10", "Alpha"})
         Assert.True(New ListViewItemComparer(0, SortOrder.Ascending).Compare(objA, objB) < 0)
         Assert.True(New ListViewItemComparer(1, SortOrder.Ascending, True).Compare(objA, objB) > 0)
         Assert.True(New ListViewItemComparer(2, SortOrder.Ascending).Compare(objA, objB) > 0)
         Assert.True(New ListViewItemComparer(2, SortOrder.Descending).Compare(objA, objB) < 0)
+        ' The sort may compare an item with itself; the ranked cell gets its text back.
+        Dim objC As New ListViewItem("Green")
+        Assert.Equal(0, New ListViewItemComparer(0, SortOrder.Ascending, False, 1).Compare(objC, objC))
+        Assert.Equal("Green", objC.Text)
     End Sub
 
     <Fact>
