@@ -476,7 +476,7 @@ RetrieveErr:
         strDescription = IIf(bNewItem, "New Person item created", "Person item details updaded")
         strAuditType = IIf(bNewItem, "A", "U")
 
-        Call modVelvidexUserMaintenance.UpdateAuditTrail("MNT", intRefNumber, 0, 0, "mntPersonnel", strAuditType, strDescription, mintPersonModifiedBy)
+        If bReturn Then Call modVelvidexUserMaintenance.UpdateAuditTrail("MNT", intRefNumber, 0, 0, "mntPersonnel", strAuditType, strDescription, mintPersonModifiedBy)
 
         Return bReturn
         Exit Function

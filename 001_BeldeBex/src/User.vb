@@ -271,7 +271,7 @@ L0:
         strAuditDescription = IIf(bNewItem = True, "New User created", "User details updaded")
         strAuditAction = IIf(bNewItem = True, "A", "U")
 
-        UpdateAuditTrail("MNT", intRefNumber, 0, 0, "mntUser", strAuditAction, strAuditDescription, CInt(Val(mstrCurrentUserId)))
+        If bFlag Then UpdateAuditTrail("MNT", intRefNumber, 0, 0, "mntUser", strAuditAction, strAuditDescription, CInt(Val(mstrCurrentUserId)))
 
         Return bFlag
 

@@ -115,7 +115,7 @@ Public Class UserLevels
 
     ''' <summary>
     ''' Shows its own error message, so callers only check the result. Finally still closes the
-    ''' connection when the Catch returns False.
+    ''' connection, where one was made, when the Catch returns False.
     ''' </summary>
     Private Function ExecuteDeleteCommand(ByVal strSQL As String) As Boolean
 
@@ -133,7 +133,7 @@ Public Class UserLevels
                 MsgBox("Error occurred in removing user access details - " & Err.Description, MsgBoxStyle.Critical, mstrMessageCaption)
                 Return False
             Finally
-                cnOleDB.Close()
+                If Not cnOleDB Is Nothing Then cnOleDB.Close()
             End Try
         Else
             Try
@@ -146,7 +146,7 @@ Public Class UserLevels
                 MsgBox("Error occurred in removing user access details - " & Err.Description, MsgBoxStyle.Critical, mstrMessageCaption)
                 Return False
             Finally
-                cnSQL.Close()
+                If Not cnSQL Is Nothing Then cnSQL.Close()
             End Try
         End If
 

@@ -420,7 +420,7 @@ DataError:
         dsTemp.Dispose()
         dsTemp = Nothing
 
-        Return True
+        Return lvwSelect.Items.Count > 0
 
 DataError:
 
@@ -506,6 +506,7 @@ DataError:
 
         ' Display error information
         ExceptionHandler()
+        form.Dispose()
         Exit Sub
 
     End Sub
@@ -567,6 +568,7 @@ DataError:
 
         ' Display error information
         ExceptionHandler()
+        form.Dispose()
         Exit Sub
 
     End Sub

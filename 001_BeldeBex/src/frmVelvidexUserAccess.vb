@@ -418,6 +418,7 @@ Public Class frmVelvidexUserAccess
                             strLevel = "PJ" & strParentLevel
                             bFound = False
                             FindTreeNode(tvwStructure, tnRootNode, strLevel, bFound)
+                            If Not bFound Then FindTreeNode(tvwStructure, tnRootNode, "PI" & strParentLevel, bFound)
                             If bFound = True Then
                                 ' Did we find the parent project node - if so, add this node to it.
                                 Dim node As TreeNode = New TreeNode(strText, lngNode, lngChildNode)

@@ -116,6 +116,7 @@ Public Class frmVelvidexUserDetails
         If Not SaveUser() Then
             MsgBox("User details could not be updated.", MsgBoxStyle.Critical + MsgBoxStyle.OKOnly, mstrMessageCaption)
             mbUserModified = False
+            Exit Sub
         Else
             mbUserModified = True
         End If
@@ -189,11 +190,13 @@ Err_1:
                 txtForenames.Text = objPerson.PersonForenames
             End If
         End With
+        frm.Dispose()
 
         Exit Sub
 
 Err_1:
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
+        Call ExceptionHandler()
 
         Exit Sub
     End Sub

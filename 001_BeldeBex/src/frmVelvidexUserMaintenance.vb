@@ -22,7 +22,7 @@ Public Class frmVelvidexUserMaintenance
 			UsersRetrieved = mbUsersRetrieved
 		End Get
 		Set(ByVal Value As Boolean)
-			mbUsersRetrieved = False
+			mbUsersRetrieved = Value
 		End Set
 	End Property
 	

@@ -176,7 +176,7 @@ Module modVelvidexUserMaintenance
 		ElseIf mstrCurrentUserName <> "" Then
 			strSQL = "SELECT * FROM mntUser WHERE mntUserName = @UserName"
 		Else
-			strSQL = ""
+			strSQL = "SELECT * FROM mntUser WHERE 1=0"
 		End If
 		
 		If GetDataSet(objDS, strSQL, mstrCurrentUserName) = False Then
