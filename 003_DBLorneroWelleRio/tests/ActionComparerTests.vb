@@ -17,4 +17,9 @@ Public Class ActionComparerTests
         Assert.Equal("Alpha Bravo Charlie", Sorted("Charlie", "Alpha", "Bravo"))
     End Sub
 
+    <Fact>
+    Public Sub OrdersCodesEndingInNoWholeNumberAsText()
+        Assert.Equal("A/1.5 A/2 A/10 A/99999999999", Sorted("A/99999999999", "A/10", "A/1.5", "A/2"))
+    End Sub
+
 End Class
