@@ -730,6 +730,9 @@ Err_Handler:
                 End If
 
                 bOK = True
+                ' The row now holds this save's stamp, so the next save of this object is checked
+                ' against it rather than refused as another user's change.
+                mdatRecordRetrievedDate = datServerDateTime
 
                 ' Get IDENTITY value for new record
                 If bNewItem Then
@@ -746,7 +749,7 @@ Err_Handler:
         End If
 
         ' This point is reached both after a save and when no row matched the id, and the audit
-        ' entry below is written in either case.
+        ' entry below is written only after a save.
         dsMain.Dispose()
         dsMain = Nothing
 
@@ -754,7 +757,7 @@ Err_Handler:
         strAuditMessage = IIf(bNewItem, "New programme created", "Main programme details updaded")
         ' "A" marks a creation and "U" an update, matching the message chosen above.
         strAuditType = IIf(bNewItem, "A", "U")
-        UpdateAuditTrail("PRG", intRefNumber, 0, 0, "prgProgramme", strAuditType, strAuditMessage, datServerDateTime, mintProgModifiedBy)
+        If bOK Then UpdateAuditTrail("PRG", intRefNumber, 0, 0, "prgProgramme", strAuditType, strAuditMessage, datServerDateTime, mintProgModifiedBy)
 
         Return (bOK)
 

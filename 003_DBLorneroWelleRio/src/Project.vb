@@ -883,9 +883,8 @@ ErrorTrap:
                         .Item("prjProjectImportanceFactor") = mintProjectImportanceFactor
 
                         ' This server time becomes what other editors are checked against.
-                        ' RecordRetrievedDate is not moved forward here. A second Update on the
-                        ' same object without a fresh Retrieve therefore finds this time later
-                        ' than its retrieval time and is refused.
+                        ' RecordRetrievedDate is moved forward to it once the save succeeds, so
+                        ' a second Update on the same object is not refused.
                         .Item("prjProjectModifiedDate") = datServerDateTime
                         .Item("prjProjectModifiedBy") = mintProjectModifiedBy
 
@@ -925,6 +924,7 @@ ErrorTrap:
                 End If
 
                 blnRecordUpdated = True
+                mdatRecordRetrievedDate = datServerDateTime
 
             End If 'whether records exist in the recordset
 
@@ -941,7 +941,7 @@ ErrorTrap:
             strAuditSummary = "Main project details updaded"
             strAuditFlag = "U"
         End If
-        Call UpdateAuditTrail("PRJ", intRefNumber, 0, 0, "prjProject", strAuditFlag, strAuditSummary, datServerDateTime, mintProjectModifiedBy)
+        If blnRecordUpdated Then Call UpdateAuditTrail("PRJ", intRefNumber, 0, 0, "prjProject", strAuditFlag, strAuditSummary, datServerDateTime, mintProjectModifiedBy)
 
         Update = blnRecordUpdated
 

@@ -54,6 +54,21 @@ Public Class ProgrammeProjectTests
     End Sub
 
     <Fact>
+    Public Sub SavedAgainAfterAddWithoutRetrieve()
+        Dim objProgramme As Programme = AddProgramme("Estates")
+        objProgramme.ProgrammeName = "Estates North"
+        Assert.True(objProgramme.Update(objProgramme.ProgrammeId))
+        Assert.Equal("Estates North", Db.Scalar("SELECT prgProgrammeName FROM prgProgramme"))
+
+        Dim objProject As New Project(False, Conn) With {.ProjectName = "New Roof", .ProjectModifiedBy = 1}
+        Assert.True(objProject.Add())
+        objProject.ProjectName = "New Roof Phase 2"
+        Assert.True(objProject.Update(objProject.ProjectId))
+        Assert.Equal("New Roof Phase 2", Db.Scalar("SELECT prjProjectName FROM prjProject"))
+        AssertNoMessages()
+    End Sub
+
+    <Fact>
     Public Sub ProjectAddUnderProgrammeRetrieveUpdate()
         Dim intProgrammeId As Integer = AddProgramme("Estates").ProgrammeId
         Dim objNew As New Project(False, Conn) With {.ProjectName = "New Roof", .ProjectCode = "NR1",
