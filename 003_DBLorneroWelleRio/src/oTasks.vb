@@ -45,6 +45,7 @@ Public Class oTasks
             ' to not completed.
             strSQL = strSQL & " AND tskTaskCompleted <> '1'"
         End If
+        If SQLWhereClause <> "" Then strSQL = strSQL & " AND (" & SQLWhereClause & ")"
 
         strSQL = strSQL & " ORDER BY tskTargetDate DESC"
 
@@ -157,6 +158,7 @@ RetrieveError:
                 ElseIf objData.TaskModified Then
                     ' add/update record
                     For Each adoNewRow In adoPrimaryRS.Tables(0).Rows
+                        If adoNewRow.RowState = DataRowState.Deleted Then Continue For
                         If adoNewRow.Item("tskTaskId") = objData.TaskId Then
                             bAddRecord = True
                             Exit For
@@ -172,6 +174,19 @@ RetrieveError:
                     End If
                     With adoNewRow
                         .Item("tskTaskDetails") = objData.TaskDetails
+                        ' The fields RetrieveRelated reads; a date of #12:00:00 AM# is written as NULL.
+                        .Item("tskPersonId") = objData.PersonId
+                        .Item("tskAssociatedType") = objData.AssociatedType
+                        .Item("tskAssociatedId") = objData.AssociatedID
+                        .Item("tskTableType") = objData.TableType
+                        .Item("tskTableItemId") = objData.TableItemID
+                        .Item("tskTargetDate") = IIf(objData.TargetDate = #12:00:00 AM#, DBNull.Value, objData.TargetDate)
+                        .Item("tskAssignedDate") = IIf(objData.AssignedDate = #12:00:00 AM#, DBNull.Value, objData.AssignedDate)
+                        .Item("tskCompletedDate") = IIf(objData.CompletedDate = #12:00:00 AM#, DBNull.Value, objData.CompletedDate)
+                        .Item("tskTaskPriority") = objData.TaskPriority
+                        .Item("tskAssignedBy") = objData.AssignedBy
+                        .Item("tskTaskType") = objData.TaskType
+                        .Item("tskTaskCompleted") = IIf(objData.TaskCompleted, 1, 0)
                         ' Uses the server time fetched above rather than the client clock.
                         .Item("tskTaskModifiedDate") = datServerDateTime
                         .Item("tskTaskModifiedBy") = objData.TaskModifiedBy

@@ -59,6 +59,30 @@ Public Class TaskAndReferenceTests
     End Sub
 
     <Fact>
+    Public Sub TasksUpdateWritesEveryFieldAndDeletesAnEditedTask()
+        Dim objTasks As New oTasks(False, Conn)
+        Dim colNew As New Collection
+        colNew.Add(New Task With {.PersonId = 5, .TaskDetails = "Survey", .TargetDate = #4/1/2024#, .TaskPriority = "High",
+                                  .TaskType = 2, .TaskModifiedBy = 1, .TaskAdded = True})
+        Assert.True(objTasks.Update(0, True, 5, False, colNew))
+
+        Dim objTask As Task = CType(Assert.Single(objTasks.RetrieveRelated(0, 5).Cast(Of Task)), Task)
+        Assert.Equal(#4/1/2024#, objTask.TargetDate)
+        Assert.Equal("High", objTask.TaskPriority)
+        Assert.Equal(2, objTask.TaskType)
+
+        Dim colOne As Collection = objTasks.RetrieveRelated(objTask.TaskId)
+        With CType(colOne(1), Task)
+            .TaskPriority = "Low"
+            .TaskModified = True
+            .TaskDeleted = True
+        End With
+        Assert.True(objTasks.Update(objTask.TaskId, False, 5, False, colOne))
+        Assert.Equal(0, Count("tskTaskList"))
+        AssertNoMessages()
+    End Sub
+
+    <Fact>
     Public Sub ReferenceItemAddsAndUpdatesItems()
         Assert.True(New DataHandler(False, Conn).ExecuteSqlScript(
             "CREATE TABLE mtgLevel (mtgLevelId INT IDENTITY(1,1) NOT NULL PRIMARY KEY, mtgLevel NVARCHAR(100) NULL, mntItemDisabled INT NULL)"))
