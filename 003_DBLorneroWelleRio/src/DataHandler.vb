@@ -185,6 +185,8 @@ PROC_ERR:
         Return bStatus
 PROC_ERR:
         bStatus = False
+        If Not cnOleDB Is Nothing Then cnOleDB.Close()
+        If Not cnSQL Is Nothing Then cnSQL.Close()
         Call ExceptionHandler()
         Return bStatus
     End Function
@@ -211,6 +213,8 @@ PROC_ERR:
         Return True
 PROC_ERR:
         bStatus = False
+        If Not cnOleDB Is Nothing Then cnOleDB.Close()
+        If Not cnSQL Is Nothing Then cnSQL.Close()
         Call ExceptionHandler()
         Return bStatus
     End Function
