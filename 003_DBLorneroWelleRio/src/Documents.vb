@@ -17,6 +17,7 @@ Public Class Documents
 
         strSQL = "SELECT *, " & IIf(mbAccessDatabase, "Now()", "GetDate()") & " as ServerDateTime  FROM mtgMeetingDocument" & _
                  " WHERE mtgMeetingSequenceId = " & intReferenceId
+        If SQLWhereClause <> "" Then strSQL = strSQL & " AND (" & SQLWhereClause & ")"
         Call RetrieveDataSet(objDS, strSQL, "")
         If objDS.Tables.Count > 0 Then
             For Each objRow In objDS.Tables(0).Rows
@@ -42,6 +43,7 @@ Public Class Documents
         Call objDS.Dispose()
         Return mcol
 PROC_ERR:
+        Call ExceptionHandler()
     End Function
 
     Public Function Update(ByVal intReferenceId As Integer, ByVal Documents As Collection) As Boolean
@@ -58,7 +60,7 @@ PROC_ERR:
         Dim bAddNewRecord As Boolean
         Dim datLastModifiedDate As Date = #12:00:00 AM#
         Dim datModifiedDate As Date = Date.Now
-        Dim strAction As String = "U"
+        Dim strAction As String = ""
         Dim strDescription As String
         Dim bUpdateOK As Boolean = False
 
@@ -104,6 +106,7 @@ PROC_ERR:
                         If objRow.RowState = DataRowState.Deleted Then Continue For
                         If objRow("mtgDocumentId") = objItem.DocumentId Then
                             bAddNewRecord = True
+                            strAction = "U"
                             Exit For
                         End If
                     Next
@@ -169,7 +172,8 @@ PROC_ERR:
             Case "D"
                 strDescription = "Document record deleted."
         End Select
-        Call UpdateAuditTrail("MTG", intReferenceId, intDocumentId, 0, "mtgMeetingDocument", strAction, strDescription, datModifiedDate, intUserId)
+        '' One entry per save, for the last document changed; none when no document changed.
+        If strAction <> "" Then Call UpdateAuditTrail("MTG", intReferenceId, intDocumentId, 0, "mtgMeetingDocument", strAction, strDescription, datModifiedDate, intUserId)
 
         Return bUpdateOK
 PROC_ERR:

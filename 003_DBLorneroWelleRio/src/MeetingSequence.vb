@@ -305,14 +305,17 @@ ErrorTrap:
     ''' </summary>
     Public Function RetrieveMinutes(ByVal intRefNumber As Integer) As Boolean
         mcolMinutes = ctrlMinutes.RetrieveRelated(intRefNumber)
+        RetrieveMinutes = Not mcolMinutes Is Nothing
         Exit Function
     End Function
     Public Function RetrieveActions(ByVal intRefNumber As Integer) As Boolean
         mcolActions = ctrlActions.RetrieveRelated(intRefNumber)
+        RetrieveActions = Not mcolActions Is Nothing
         Exit Function
     End Function
     Public Function RetrieveDocuments(ByVal intRefNumber As Integer) As Boolean
         mcolDocuments = ctrlDocuments.RetrieveRelated(intRefNumber, "")
+        RetrieveDocuments = Not mcolDocuments Is Nothing
         Exit Function
     End Function
 
@@ -433,6 +436,9 @@ ErrorTrap:
                 ' Only the first 100 characters of the title go into the audit text, and only for
                 ' adds.
                 strAuditDescription = Left(mstrMeetingTitle, 100)
+            Else
+                ' No row has that id, so nothing is saved and no audit entry is written.
+                Exit Function
             End If
 
             'finally commit the changes
@@ -465,6 +471,9 @@ ErrorTrap:
                 mintMeetingSequenceId = CInt(dsUpdate.Tables(0).Rows(0)("mtgMeetingSequenceId"))
                 intReferenceId = mintMeetingSequenceId
             End If
+            ' The row now holds this save's stamp, so the next save of this object is checked
+            ' against it rather than refused as another user's change.
+            mdatRecordRetrievedDate = datServerDateTime
 
         End If
 

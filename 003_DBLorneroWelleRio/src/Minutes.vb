@@ -103,10 +103,11 @@ Err_Handler:
 		Dim datMaxModifiedDate As Date = Date.MinValue
 		Dim datServerDateTimeNow As Date = Now
 		' One audit entry is written per call. Its type, reason id and user come from the last
-		' record that set them, and the type stays "U" when no record sets it.
-		Dim strTransType As String = "U"
+		' record that set them, and the type stays empty, with no entry, when no record sets it.
+		Dim strTransType As String = ""
 		Dim intModifiedBy As Integer
 		Dim intReasonValueId As Integer
+		Dim colDeletedIds As New Collection
 		Dim strAuditDescription As String
 		Dim strParameter As String
 
@@ -147,6 +148,7 @@ Err_Handler:
 							strTransType = "D"
 							intModifiedBy = objThisRecord.MeetingModifiedBy
 							intReasonValueId = objThisRecord.MeetingId
+							colDeletedIds.Add(objThisRecord.MeetingId)
 							' The row is only marked here. The DELETE is sent by the adapter
 							' Update below.
 							dr.Delete()
@@ -171,6 +173,7 @@ Err_Handler:
 						If dr.RowState = DataRowState.Deleted Then Continue For
 						If dr("mtgMeetingId") = objThisRecord.MeetingId Then
 							blnUpdateRec = True
+							strTransType = "U"
 							Exit For
 						End If
 					Next
@@ -245,10 +248,10 @@ Err_Handler:
 			bSuccess = True
 		End If
 
-		' *** If meeting has been deleted - remove associated minutes attendees
-		If strTransType = "D" Then
-			RemoveMeetingAttendeeData(intReasonValueId)
-		End If
+		' *** For each meeting deleted - remove associated minutes attendees
+		For Each intDeletedId As Integer In colDeletedIds
+			RemoveMeetingAttendeeData(intDeletedId)
+		Next
 
 		Select Case strTransType
 			Case Is = "A"
@@ -260,7 +263,7 @@ Err_Handler:
 		End Select
 
 		' Not reached when the concurrency check returns early or an error is raised.
-		Call UpdateAuditTrail("MTG", intReferenceId, intReasonValueId, 0, "mtgMeetingMinutes", _
+		If strTransType <> "" Then Call UpdateAuditTrail("MTG", intReferenceId, intReasonValueId, 0, "mtgMeetingMinutes", _
 							strTransType, strAuditDescription, datServerDateTimeNow, intModifiedBy)
 
 		Return bSuccess
@@ -271,8 +274,8 @@ Err_Handler:
 #Region "UpdateAttendeeDetails"
 	''' <summary>
 	''' Makes the stored attendees of a meeting match dtData. Stored rows whose mtgAttendeeId is
-	''' absent from dtData are deleted, Added rows are inserted, Modified rows update the matching
-	''' row, and Unchanged rows are left alone. dtData must still carry its row states, so
+	''' absent from dtData, or only in rows deleted there, are deleted, Added rows are inserted,
+	''' Modified rows update the matching row, and Unchanged rows are left alone. dtData must still carry its row states, so
 	''' AcceptChanges must not be called on it beforehand.
 	''' </summary>
 	Public Function UpdateAttendeeData(ByVal intMeetingId As Integer, ByVal intUserID As Integer, ByVal dtData As DataTable) As Boolean
@@ -287,6 +290,7 @@ Err_Handler:
 		Dim dr As DataRow
 
 		On Error GoTo Err_Handler
+		Call RetrieveCurrentServerDateTime()
 
 		strSQL = "SELECT * FROM mtgMeetingAttendee WHERE mtgMeetingId = " & intMeetingId
 		If mbAccessDatabase Then
@@ -308,6 +312,8 @@ Err_Handler:
 			For Each dr In ds.Tables(0).Rows
 				blnUpdateRec = False
 				For Each drCurrent In dtData.Rows
+					' A row the caller deleted cannot be read, and its attendee is removed.
+					If drCurrent.RowState = DataRowState.Deleted Then Continue For
 					If dr("mtgAttendeeId") = drCurrent("mtgAttendeeId") Then
 						blnUpdateRec = True
 						Exit For
@@ -322,8 +328,8 @@ Err_Handler:
 
 				blnUpdateRec = False
 
-				' Reading a field of a Deleted row in dtData raises an error, and the call then
-				' returns False.
+				' A Deleted row in dtData is neither Added nor Modified, so its fields, which cannot
+				' be read, are never touched here.
 				If drCurrent.RowState = DataRowState.Added Then
 					dr = ds.Tables(0).NewRow
 					blnUpdateRec = True

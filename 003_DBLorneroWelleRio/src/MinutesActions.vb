@@ -109,7 +109,7 @@ ErrorHandler:
         Dim datDataRow As DataRow
         Dim datServerDate As Date = Date.MinValue
         Dim datModifiedDate As Date = Date.Now
-        Dim strUpdateType As String = "U"
+        Dim strUpdateType As String = ""
         Dim strDescription As String
         Dim intAuditID As Integer
         Dim strDetails As String
@@ -178,6 +178,7 @@ ErrorHandler:
                         If datDataRow.RowState <> DataRowState.Deleted Then
                             If datDataRow("mtgActionId") = Action.ActionId Then
                                 bExists = True
+                                strUpdateType = "U"
                                 Exit For
                             End If
                         End If
@@ -249,7 +250,7 @@ ErrorHandler:
         End If
 
         ' One audit entry is written per call. Its type, id, user and details come from the last
-        ' action that set them. The type is "U" if no action changed it.
+        ' action that set them. No entry is written if no action changed.
         Select Case strUpdateType
             Case "A"
                 strDescription = "New Meeting Action " & strDetails & " record added."
@@ -259,8 +260,7 @@ ErrorHandler:
                 strDescription = "Meeting Actions record deleted."
         End Select
 
-        ' This runs even when the dataset held no table and nothing was saved.
-        UpdateAuditTrail("MTG", intReferenceId, intAuditID, 0, "mtgMeetingActions", strUpdateType, strDescription, datModifiedDate, intModifiedBy)
+        If strUpdateType <> "" Then UpdateAuditTrail("MTG", intReferenceId, intAuditID, 0, "mtgMeetingActions", strUpdateType, strDescription, datModifiedDate, intModifiedBy)
 
         Exit Function
 
@@ -270,9 +270,10 @@ ErrorHandler:
 
 
     ''' <summary>
-    ''' Makes the stored updates of one action match dtData. Stored rows missing from dtData are
-    ''' deleted, Added rows are inserted, and Modified rows overwrite their stored row. dtData must
-    ''' still carry its row states, so AcceptChanges must not have been called on it.
+    ''' Makes the stored updates of one action match dtData. Stored rows missing from dtData, or
+    ''' only in rows deleted there, are deleted, Added rows are inserted, and Modified rows
+    ''' overwrite their stored row. dtData must still carry its row states, so AcceptChanges must
+    ''' not have been called on it.
     ''' </summary>
     Public Function UpdateActionUpdateData(ByVal intActionId As Integer, ByVal intSequenceId As Integer, ByVal intUserID As Integer, ByVal dtData As DataTable) As Boolean
 
@@ -294,6 +295,7 @@ ErrorHandler:
         On Error GoTo ErrorHandler
 
         UpdateActionUpdateData = False
+        RetrieveCurrentServerDateTime()
 
         strSQL = "SELECT * FROM mtgMeetingActionUpdate WHERE mtgActionId = " & CStr(intActionId)
 
@@ -315,6 +317,8 @@ ErrorHandler:
             For Each datDataRow In datDataSet.Tables(0).Rows
                 blnExists = False
                 For Each datDataRowToCheck In dtData.Rows
+                    ' A row the caller deleted cannot be read, and its update is removed.
+                    If datDataRowToCheck.RowState = DataRowState.Deleted Then Continue For
                     If datDataRow("mtgActionUpdateId") = datDataRowToCheck("mtgActionUpdateId") Then
                         blnExists = True
                         Exit For
@@ -364,14 +368,14 @@ ErrorHandler:
                     datDataRow("mtgMeetingId") = 0
                     datDataRow("mtgMeetingSequenceId") = intSequenceId
                     datDataRow("mtgActionUpdateId") = intActionUpdateId
-                    ' A missing or invalid date is written as Date.MinValue here, not as DBNull.
-                    datDataRow("mtgActionUpdateDate") = datUpdateDate
+                    ' A missing or invalid date is written as DBNull.
+                    datDataRow("mtgActionUpdateDate") = IIf(datUpdateDate = Date.MinValue, DBNull.Value, datUpdateDate)
                     strDetails = datDataRowToCheck("mtgActionUpdateDetails").ToString
                     If strDetails = "" And mbAccessDatabase = True Then
                         strDetails = Space(1)
                     End If
                     datDataRow("mtgActionUpdateDetails") = strDetails
-                    ' Uses datServerDateTime as it stands; this method does not refresh it.
+                    ' The server time fetched at the start of this method.
                     datDataRow("mtgActionUpdateModifiedDate") = datServerDateTime
                     datDataRow("mtgActionUpdateModifiedBy") = intUserID
 
@@ -440,7 +444,7 @@ ErrorHandler:
                 cmSQL.ExecuteNonQuery()
             Catch
                 MsgBox("Error occurred in removing associated benefit measurement details - " & Err.Description, MsgBoxStyle.Critical, "Lornero welleRio")
-                ExecuteDeleteCommand = False
+                Return False
             Finally
                 cnOleDB.Close()
             End Try
@@ -453,7 +457,7 @@ ErrorHandler:
                 cmSQLsql.ExecuteNonQuery()
             Catch
                 MsgBox("Error occurred in removing associated benefit measurement details - " & Err.Description, MsgBoxStyle.Critical, "Lornero welleRio")
-                ExecuteDeleteCommand = False
+                Return False
             Finally
                 cnSQL.Close()
             End Try

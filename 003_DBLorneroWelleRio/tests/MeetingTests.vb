@@ -27,6 +27,15 @@ Public Class MeetingTests
         Return dtAttendees
     End Function
 
+    ' The progress-update table a caller hands to MinutesActions.UpdateActionUpdateData.
+    Private Shared Function NewActionUpdateTable() As DataTable
+        Dim dtUpdates As New DataTable
+        dtUpdates.Columns.Add("mtgActionUpdateId", GetType(Integer))
+        dtUpdates.Columns.Add("mtgActionUpdateDate", GetType(Date))
+        dtUpdates.Columns.Add("mtgActionUpdateDetails", GetType(String))
+        Return dtUpdates
+    End Function
+
     ' Adds a sequence with two minutes, three actions and a document through MeetingSequence.
     Private Function AddSequence() As Integer
         Dim objSeq As New MeetingSequence(False, Conn) With {.MeetingTitle = "Board", .MeetingLevelId = 2, .MeetingSequenceModifiedBy = 1}
@@ -55,11 +64,14 @@ Public Class MeetingTests
         Assert.Equal("M1 M2", String.Join(" ", objSeq.Minutes.Cast(Of Minute).Select(Function(m) m.MeetingCode).OrderBy(Function(c) c)))
         Assert.Equal("A/1 A/2 A/10", String.Join(" ", objSeq.Actions.Cast(Of MinutesAction).Select(Function(a) a.ActionCode)))
         Assert.Equal("Agenda", Assert.Single(objSeq.Documents.Cast(Of Document)).DocumentName)
+        ' Nothing changed in the children: no audit entry.
+        Assert.True(objSeq.MinutesUpdate() And objSeq.ActionsUpdate() And objSeq.DocumentsUpdate())
 
         objSeq.MeetingTitle = "Main Board"
         Assert.True(objSeq.Update(intSeq))
         Assert.Equal("Main Board", Db.Scalar("SELECT mtgMeetingTitle FROM mtgMeetingSequence WHERE mtgMeetingSequenceId = " & intSeq))
         Assert.Equal(1, Count("mtgMeetingSequence"))
+        Assert.Equal(1, Count("mntAuditTrail WHERE mntAuditAction = 'U'"))
         AssertNoMessages()
     End Sub
 
@@ -107,6 +119,10 @@ Public Class MeetingTests
         Assert.True(objAdd.Retrieve(intSeq, True))
         objAdd.Documents.Add(NewDocument(intSeq, 2, "Minutes pack"), "2")
         Assert.True(objAdd.DocumentsUpdate())
+        Dim dtAttendees As DataTable = NewAttendeeTable()
+        dtAttendees.Rows.Add(21, 1, 0, 0, 0)
+        Assert.True(New Minutes().UpdateAttendeeData(1, 1, dtAttendees))
+        Assert.True(New Minutes().UpdateAttendeeData(2, 1, dtAttendees))
 
         ' In each table the deleted row comes before the modified one.
         Dim objSeq As New MeetingSequence(False, Conn)
@@ -127,8 +143,13 @@ Public Class MeetingTests
         Assert.Equal(1, Count("mtgMeetingMinutes"))
         Assert.Equal("2", Db.Scalar("SELECT mtgDocumentVersion FROM mtgMeetingDocument WHERE mtgDocumentId = 2"))
         Assert.Equal(1, Count("mtgMeetingDocument"))
+        ' The attendees of the deleted minute go; the one audit entry of each save names the
+        ' modified item as updated.
+        Assert.Equal(0, Count("mtgMeetingAttendee WHERE mtgMeetingId = 1"))
+        Assert.Equal(1, Count("mtgMeetingAttendee WHERE mtgMeetingId = 2"))
+        Assert.Equal(2, Count("mntAuditTrail WHERE mntAuditAction = 'U' AND mntAuditChildID = 2"))
 
-        Dim dtAttendees As DataTable = NewAttendeeTable()
+        dtAttendees = NewAttendeeTable()
         For Each intAttendee As Integer In {11, 12, 13}
             dtAttendees.Rows.Add(intAttendee, 1, 0, 0, 0)
         Next
@@ -161,10 +182,7 @@ Public Class MeetingTests
         Assert.Equal(1, Count("mtgMeetingAttendee WHERE mtgMeetingId = 1 AND mtgAttendeeId = 5 AND mtgAttendeeAttended = 1 AND mtgAttendeeCopy = 1"))
         Assert.Equal(1, Count("mtgMeetingAttendee"))
 
-        Dim dtUpdates As New DataTable
-        dtUpdates.Columns.Add("mtgActionUpdateId", GetType(Integer))
-        dtUpdates.Columns.Add("mtgActionUpdateDate", GetType(Date))
-        dtUpdates.Columns.Add("mtgActionUpdateDetails", GetType(String))
+        Dim dtUpdates As DataTable = NewActionUpdateTable()
         dtUpdates.Rows.Add(1, #3/2/2024#, "Quote requested")
         dtUpdates.Rows.Add(2, #3/9/2024#, "Quote received")
         Assert.True(New MinutesActions().UpdateActionUpdateData(2, intSeq, 1, dtUpdates))
@@ -177,6 +195,57 @@ Public Class MeetingTests
         Assert.Equal("Quote accepted", Db.Scalar("SELECT mtgActionUpdateDetails FROM mtgMeetingActionUpdate WHERE mtgActionUpdateId = 2"))
         Assert.Equal(1, Count("mtgMeetingActionUpdate"))
         AssertNoMessages()
+    End Sub
+
+    <Fact>
+    Public Sub SequenceSavedAgainWithoutRetrieveButNotWhenItsRowIsGone()
+        Dim objSeq As New MeetingSequence(False, Conn) With {.MeetingTitle = "Board", .MeetingSequenceModifiedBy = 1}
+        Assert.True(objSeq.Update(0, True))
+        Dim intSeq As Integer = objSeq.MeetingSequenceId
+        objSeq.MeetingTitle = "Main Board"
+        Assert.True(objSeq.Update(intSeq))
+        Assert.Equal("Main Board", Db.Scalar("SELECT mtgMeetingTitle FROM mtgMeetingSequence WHERE mtgMeetingSequenceId = " & intSeq))
+        AssertNoMessages()
+
+        Db.Scalar("DELETE FROM mtgMeetingSequence")
+        Assert.False(objSeq.Update(intSeq))
+        Assert.Equal(1, Count("mntAuditTrail WHERE mntAuditTable = 'mtgMeetingSequence' AND mntAuditAction = 'U'"))
+    End Sub
+
+    <Fact>
+    Public Sub CallersDeletedRowsAndClearedDatesAreSaved()
+        ' As in a caller's fresh process: the connection is set and no server time read yet.
+        Dim objHandler As New DataHandler(False, Conn)
+        Velvidex.datServerDateTime = Date.MinValue
+        Dim dtAttendees As DataTable = NewAttendeeTable()
+        dtAttendees.Rows.Add(5, 1, 0, 0, 0)
+        dtAttendees.Rows.Add(6, 1, 0, 0, 0)
+        Assert.True(New Minutes().UpdateAttendeeData(1, 1, dtAttendees))
+        dtAttendees.AcceptChanges()
+        dtAttendees.Rows(0).Delete()
+        Assert.True(New Minutes().UpdateAttendeeData(1, 1, dtAttendees))
+        Assert.Equal(6, CInt(Db.Scalar("SELECT mtgAttendeeId FROM mtgMeetingAttendee")))
+
+        Velvidex.datServerDateTime = Date.MinValue
+        Dim dtUpdates As DataTable = NewActionUpdateTable()
+        dtUpdates.Rows.Add(1, #3/2/2024#, "Quote requested")
+        dtUpdates.Rows.Add(2, #3/9/2024#, "Quote received")
+        Assert.True(New MinutesActions().UpdateActionUpdateData(2, 1, 1, dtUpdates))
+        dtUpdates.AcceptChanges()
+        dtUpdates.Rows(0).Delete()
+        dtUpdates.Rows(1)("mtgActionUpdateDate") = DBNull.Value
+        Assert.True(New MinutesActions().UpdateActionUpdateData(2, 1, 1, dtUpdates))
+        Assert.Equal(1, Count("mtgMeetingActionUpdate WHERE mtgActionUpdateId = 2 AND mtgActionUpdateDate IS NULL"))
+        Assert.Equal(1, Count("mtgMeetingActionUpdate"))
+        AssertNoMessages()
+    End Sub
+
+    <Fact>
+    Public Sub DocumentRowThatCannotBeReadIsReported()
+        Dim objHandler As New DataHandler(False, Conn)
+        Db.Scalar("INSERT INTO mtgMeetingDocument (mtgDocumentId, mtgMeetingSequenceId, mtgDocumentName) VALUES (1, 1, 'Agenda')")
+        Assert.Null(New Documents().RetrieveRelated(1))
+        Assert.Contains("An error has occurred", Assert.Single(Dialogs.Messages))
     End Sub
 
     <Fact>
