@@ -172,7 +172,7 @@ PROC_ERR:
             Case "D"
                 strDescription = "Document record deleted."
         End Select
-        '' One entry per save, for the last document changed; none when no document changed.
+        ' One entry per save, for the last document changed; none when no document changed.
         If strAction <> "" Then Call UpdateAuditTrail("MTG", intReferenceId, intDocumentId, 0, "mtgMeetingDocument", strAction, strDescription, datModifiedDate, intUserId)
 
         Return bUpdateOK

@@ -275,8 +275,8 @@ Err_Handler:
 	''' <summary>
 	''' Makes the stored attendees of a meeting match dtData. Stored rows whose mtgAttendeeId is
 	''' absent from dtData, or only in rows deleted there, are deleted, Added rows are inserted,
-	''' Modified rows update the matching row, and Unchanged rows are left alone. dtData must still carry its row states, so
-	''' AcceptChanges must not be called on it beforehand.
+	''' Modified rows update the matching row, and Unchanged rows are left alone. dtData must
+	''' still carry its row states, so AcceptChanges must not be called on it beforehand.
 	''' </summary>
 	Public Function UpdateAttendeeData(ByVal intMeetingId As Integer, ByVal intUserID As Integer, ByVal dtData As DataTable) As Boolean
 		Dim ds As New DataSet
