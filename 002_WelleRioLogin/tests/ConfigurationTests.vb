@@ -17,11 +17,11 @@ Public Class ConfigurationTests
     End Sub
 
     ' Writes the settings file through SaveNewConfigParameters.
-    Private Sub SaveSettings(ByVal strDatabasePath As String)
+    Friend Sub SaveSettings(ByVal strDatabasePath As String, Optional ByVal strConnection As String = CONNECTION)
         ClearGlobals()
         mstrApplicationPath = Application.StartupPath & "\"
         mstrDatabasePath = strDatabasePath
-        mstrDatabaseProvider = CONNECTION
+        mstrDatabaseProvider = strConnection
         Assert.True(SaveNewConfigParameters())
         ClearGlobals()
     End Sub

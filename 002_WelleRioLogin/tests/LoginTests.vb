@@ -66,14 +66,12 @@ Public Class LoginTests
         ' The application started is a script that writes one argument a line.
         File.WriteAllText(Path.Combine(strFolder, "main.exe"), "#!/bin/sh" & vbLf & "printf '%s\n' ""$@"" > """ & strArguments & """" & vbLf)
         Process.Start("chmod", "+x """ & Path.Combine(strFolder, "main.exe") & """").WaitForExit()
-        Call New ConfigurationTests().KeepingSettingsFile(
+        Dim objSettings As New ConfigurationTests()
+        Call objSettings.KeepingSettingsFile(
             Sub()
                 Using objSql As New SqlStandIn(), objDriver As New DialogDriver()
                     objSql.Scalar("INSERT INTO mntUser (mntUserId, mntUserName, mntUserPassword, mntUserDisabled) VALUES (2, 'jbloggs', 'two words', 0)")
-                    mstrApplicationPath = Application.StartupPath & "\"
-                    mstrDatabasePath = "welleRio"
-                    mstrDatabaseProvider = objSql.ConnectionString
-                    Assert.True(SaveNewConfigParameters())
+                    objSettings.SaveSettings("welleRio", objSql.ConnectionString)
                     mstrApplication = Path.Combine(strFolder, "main")
                     objDriver.Answer(Of frmWelleRioLogin)(
                         Sub(f) f.BeginInvoke(New MethodInvoker(
