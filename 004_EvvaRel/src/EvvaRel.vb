@@ -67,7 +67,7 @@ Public Class EvvaRel
 
 #End Region
 
-#Region "たたたたた Events たたたたた"
+#Region "Events"
 
     Private Sub NumericTextBox_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles MyBase.KeyPress
         Dim intKey As Integer
@@ -132,12 +132,12 @@ Public Class EvvaRel
         End If
 
         '入力されたvalueがMAX値を超えている場合はMAX値をセット
-        If Val(Replace(strDisplay, ",", "")) > System.Convert.ToDouble(mdecMaxValue) Then
+        If Val(Replace(strDisplay, ",", "")) > mdecMaxValue Then
             strDisplay = mdecMaxValue.ToString()
         End If
 
         '入力されたvalueがMin値に満たない場合はMin値をセット
-        If Val(Replace(strDisplay, ",", "")) < System.Convert.ToDouble(mdecMinValue) Then
+        If Val(Replace(strDisplay, ",", "")) < mdecMinValue Then
             strDisplay = mdecMinValue.ToString()
         End If
 
