@@ -18,7 +18,7 @@ Partial Class frmWelleRioLocateDatabase
 	'Required by the Windows Form Designer
 	Private components As System.ComponentModel.IContainer
     Friend WithEvents btnCancel As System.Windows.Forms.Button
-    Friend WithEvents grpLicense As System.Windows.Forms.GroupBox
+    Friend WithEvents grpDatabase As System.Windows.Forms.GroupBox
     Friend WithEvents btnOK As System.Windows.Forms.Button
     Friend WithEvents btnFindDatabase As System.Windows.Forms.Button
     'NOTE: The following procedure is required by the Windows Form Designer
@@ -27,10 +27,10 @@ Partial Class frmWelleRioLocateDatabase
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
         Dim resources As System.Resources.ResourceManager = New System.Resources.ResourceManager(GetType(frmWelleRioLocateDatabase))
         Me.btnCancel = New System.Windows.Forms.Button
-        Me.grpLicense = New System.Windows.Forms.GroupBox
+        Me.grpDatabase = New System.Windows.Forms.GroupBox
         Me.btnFindDatabase = New System.Windows.Forms.Button
         Me.btnOK = New System.Windows.Forms.Button
-        Me.grpLicense.SuspendLayout()
+        Me.grpDatabase.SuspendLayout()
         Me.SuspendLayout()
         '
         'btnCancel
@@ -43,16 +43,16 @@ Partial Class frmWelleRioLocateDatabase
         Me.btnCancel.TabIndex = 4
         Me.btnCancel.Text = "Cancel"
         '
-        'grpLicense
+        'grpDatabase
         '
-        Me.grpLicense.Controls.AddRange(New System.Windows.Forms.Control() {Me.btnFindDatabase})
-        Me.grpLicense.ForeColor = System.Drawing.SystemColors.ActiveCaption
-        Me.grpLicense.Location = New System.Drawing.Point(7, 8)
-        Me.grpLicense.Name = "grpLicense"
-        Me.grpLicense.Size = New System.Drawing.Size(304, 62)
-        Me.grpLicense.TabIndex = 3
-        Me.grpLicense.TabStop = False
-        Me.grpLicense.Text = "Please initialise the location of the welleRio database"
+        Me.grpDatabase.Controls.AddRange(New System.Windows.Forms.Control() {Me.btnFindDatabase})
+        Me.grpDatabase.ForeColor = System.Drawing.SystemColors.ActiveCaption
+        Me.grpDatabase.Location = New System.Drawing.Point(7, 8)
+        Me.grpDatabase.Name = "grpDatabase"
+        Me.grpDatabase.Size = New System.Drawing.Size(304, 62)
+        Me.grpDatabase.TabIndex = 3
+        Me.grpDatabase.TabStop = False
+        Me.grpDatabase.Text = "Please initialise the location of the welleRio database"
         '
         'btnFindDatabase
         '
@@ -79,7 +79,7 @@ Partial Class frmWelleRioLocateDatabase
         '
         Me.AutoScaleBaseSize = New System.Drawing.Size(5, 13)
         Me.ClientSize = New System.Drawing.Size(320, 104)
-        Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.btnCancel, Me.grpLicense, Me.btnOK})
+        Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.btnCancel, Me.grpDatabase, Me.btnOK})
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
         Me.MaximizeBox = False
@@ -88,7 +88,7 @@ Partial Class frmWelleRioLocateDatabase
         Me.ShowInTaskbar = False
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Me.Text = "WelleRio Database Connection"
-        Me.grpLicense.ResumeLayout(False)
+        Me.grpDatabase.ResumeLayout(False)
         Me.ResumeLayout(False)
 
     End Sub

@@ -134,10 +134,10 @@ Module modWelleRioLogin
         Dim rsTemp As DataSet = Nothing
         Dim bDetailsCorrect As Boolean = False
         Dim bPassword As Boolean
-        Dim mstrUserPassword As String
+        Dim strUserPassword As String
         Dim strUserID As String
         Dim row As DataRow
-        Dim mstrUserDisabled As String
+        Dim strUserDisabled As String
 
         'Go to the users table and get the users ID.
         '------------------------------------------------
@@ -153,13 +153,13 @@ Module modWelleRioLogin
                     If .Tables(0).Rows.Count > 0 Then
                         row = .Tables(0).Rows(0)
                         strUserID = row("mntUserID").ToString
-                        mstrUserPassword = row("mntUserPassword").ToString
-                        mstrUserDisabled = row("mntUserDisabled").ToString
+                        strUserPassword = row("mntUserPassword").ToString
+                        strUserDisabled = row("mntUserDisabled").ToString
 
                         'Check that the account is enabled.
                         '------------------------------------------------
 
-                        If mstrUserDisabled = "1" Then
+                        If strUserDisabled = "1" Then
                             MsgBox("User account has been disabled.", vbExclamation, mstrMessageCaption)
                             bDetailsCorrect = False
                             Return bDetailsCorrect
@@ -168,7 +168,7 @@ Module modWelleRioLogin
                         'Check that the password is correct.
                         '----------------------------------------
 
-                        If mstrUserPassword = mstrPassword Then
+                        If strUserPassword = mstrPassword Then
 
                             'All details are correct, so set the knowledge 
                             'base for the current user.
