@@ -1,4 +1,4 @@
-' L1 and L2: the settings file that SaveNewConfigParameters writes and PopulateConfigParameters reads
+' The settings file that SaveNewConfigParameters writes and PopulateConfigParameters reads
 ' (from the tests' bin folder, which is Application.StartupPath), and the Locate Database dialog.
 Public Class ConfigurationTests
 

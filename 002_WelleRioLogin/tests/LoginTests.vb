@@ -1,4 +1,4 @@
-' L3: the login form and the user check that Sub Main runs before it starts the main application.
+' The login form and the user check that Sub Main runs before it starts the main application.
 Public Class LoginTests
 
     ' Calls one of the module's private functions, as Sub Main does.

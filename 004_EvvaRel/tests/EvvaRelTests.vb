@@ -1,4 +1,4 @@
-' Tests of the EvvaRel numeric TextBox (job J11): the key filter and the Validating rules,
+' Tests of the EvvaRel numeric TextBox: the key filter and the Validating rules,
 ' through a real control.
 Public Class EvvaRelTests
 
