@@ -418,14 +418,14 @@ ErrorTrap:
 
                 ' An empty purpose becomes one space on Access only. This also changes the value
                 ' held by this object, not just the saved row.
-                If CBool(mbAccessDatabase = True) And (mstrMeetingPurpose = "") Then
+                If mbAccessDatabase = True And (mstrMeetingPurpose = "") Then
                     mstrMeetingPurpose = Space(1)
                 End If
                 dr("mtgMeetingPurpose") = mstrMeetingPurpose
                 dr("mtgSequenceDisabled") = CStr(IIf(mbMeetingSequenceDisabled, 1, 0))
 
                 'update last modified details
-                datAuditDate = CDate(datServerDateTime)
+                datAuditDate = datServerDateTime
                 ' Stamped with the database server time fetched at the start, so it is on the same
                 ' clock as RecordRetrievedDate for the next conflict check.
                 dr("mtgMeetingModifiedDate") = datServerDateTime
@@ -490,7 +490,7 @@ ErrorTrap:
         End Select
 
         ' Reached only after the save completes. A refused or failed save exits before this.
-        UpdateAuditTrail("MTG", CInt(intReferenceId), 0, 0, "mtgMeetingSequence", strType, strAuditDescription, _
+        UpdateAuditTrail("MTG", intReferenceId, 0, 0, "mtgMeetingSequence", strType, strAuditDescription, _
             datAuditDate, intUserId)
 
         Update = bResult

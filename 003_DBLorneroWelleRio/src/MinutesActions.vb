@@ -128,12 +128,12 @@ ErrorHandler:
         ' primary key.
         strSQL = "SELECT * FROM mtgMeetingAction WHERE mtgMeetingSequenceId = " & CStr(intReferenceId)
         If mbAccessDatabase = True Then
-            cnOleDB = New OleDbConnection(CStr(mstrConn))
+            cnOleDB = New OleDbConnection(mstrConn)
             daUpd = New OleDbDataAdapter(strSQL, cnOleDB)
             cmBuilder = New OleDbCommandBuilder(daUpd)
             daUpd.Fill(datDataSet)
         Else
-            cnSQL = New SqlConnection(CStr(mstrConn))
+            cnSQL = New SqlConnection(mstrConn)
             daUpdSQL = New SqlDataAdapter(strSQL, cnSQL)
             cmBuilderSQL = New SqlCommandBuilder(daUpdSQL)
             daUpdSQL.Fill(datDataSet)
@@ -300,12 +300,12 @@ ErrorHandler:
         strSQL = "SELECT * FROM mtgMeetingActionUpdate WHERE mtgActionId = " & CStr(intActionId)
 
         If mbAccessDatabase = True Then
-            cnOleDB = New OleDbConnection(CStr(mstrConn))
+            cnOleDB = New OleDbConnection(mstrConn)
             daUpd = New OleDbDataAdapter(strSQL, cnOleDB)
             cmBuilder = New OleDbCommandBuilder(daUpd)
             daUpd.Fill(datDataSet)
         Else
-            cnSQL = New SqlConnection(CStr(mstrConn))
+            cnSQL = New SqlConnection(mstrConn)
             daUpdSQL = New SqlDataAdapter(strSQL, cnSQL)
             cmBuilderSQL = New SqlCommandBuilder(daUpdSQL)
             daUpdSQL.Fill(datDataSet)
@@ -438,7 +438,7 @@ ErrorHandler:
         If mbAccessDatabase = True Then
             'opens a connection and command object for MS Access
             Try
-                cnOleDB = New OleDbConnection(CStr(mstrConn))
+                cnOleDB = New OleDbConnection(mstrConn)
                 cnOleDB.Open()
                 cmSQL = New OleDbCommand(strSQL, cnOleDB)
                 cmSQL.ExecuteNonQuery()
@@ -451,7 +451,7 @@ ErrorHandler:
         Else
             'opens a connection and command object for SQL Server
             Try
-                cnSQL = New SqlConnection(CStr(mstrConn))
+                cnSQL = New SqlConnection(mstrConn)
                 cnSQL.Open()
                 cmSQLsql = New SqlCommand(strSQL, cnSQL)
                 cmSQLsql.ExecuteNonQuery()

@@ -635,8 +635,8 @@ Public Class Project
                     mstrProjectCode = .Item("prjProjectCode").ToString
                     ' Only a value whose text is exactly "1" gives True. NULL and any other text
                     ' give False.
-                    mbProjectDisabled = IIf(.Item("prjProjectDisabled").ToString = CStr(1), True, False)
-                    mbProjectInitiative = IIf(.Item("prjProjectInitiative").ToString = CStr(1), True, False)
+                    mbProjectDisabled = IIf(.Item("prjProjectDisabled").ToString = "1", True, False)
+                    mbProjectInitiative = IIf(.Item("prjProjectInitiative").ToString = "1", True, False)
                     ' A NULL column turns into "", which is not numeric, so the field gets 0.
                     ' Otherwise the text is converted to Integer implicitly under Option Strict
                     ' Off. Example: "42" gives 42.
@@ -644,7 +644,7 @@ Public Class Project
                     mintProjectParentOrgID = IIf(IsNumeric(.Item("prjProjectParentOrgID").ToString), .Item("prjProjectParentOrgID").ToString, 0)
                     mstrProjectParentProgName = .Item("prgProgrammeName").ToString
                     mstrProjectParentOrgName = .Item("orgOrganisationName").ToString
-                    mbProjectSubProject = IIf(.Item("prjProjectSubProject").ToString = CStr(1), True, False)
+                    mbProjectSubProject = IIf(.Item("prjProjectSubProject").ToString = "1", True, False)
                     mintProjectParentProjectID = IIf(IsNumeric(.Item("prjProjectParentProjectID").ToString), .Item("prjProjectParentProjectID").ToString, 0)
                     mintProjectStatus = IIf(IsNumeric(.Item("prjProjectStatus").ToString), .Item("prjProjectStatus").ToString, 0)
                     mdecProjectPercentComplete = IIf(IsNumeric(.Item("prjProjectPercentComplete").ToString), .Item("prjProjectPercentComplete").ToString, 0)
@@ -669,7 +669,7 @@ Public Class Project
                     ' as 0 when the project has no parent programme.
                     mintProjectParentProgCurrency = IIf(IsNumeric(.Item("prgProgBudgetCurrency")), .Item("prgProgBudgetCurrency").ToString, 0)
                     mdecProjectCostToDate = IIf(IsDBNull(.Item("prjProjectCostToDate")), sysNull, .Item("prjProjectCostToDate").ToString)
-                    mbProjectCostToDateOverride = IIf(.Item("prjProjectCostToDateOverride").ToString = CStr(1), True, False)
+                    mbProjectCostToDateOverride = IIf(.Item("prjProjectCostToDateOverride").ToString = "1", True, False)
                     mdecProjectCostExpected = IIf(IsDBNull(.Item("prjProjectCostExpected")), sysNull, .Item("prjProjectCostExpected").ToString)
                     mdecProjectCostActual = IIf(IsDBNull(.Item("prjProjectCostActual")), sysNull, .Item("prjProjectCostActual").ToString)
                     mdecProjectBenefitExpected = IIf(IsDBNull(.Item("prjProjectBenefitExpected")), sysNull, .Item("prjProjectBenefitExpected").ToString)
@@ -684,14 +684,14 @@ Public Class Project
                     mstrProjectNotes = Trim(.Item("prjProjectNotes").ToString)
                     mstrProjectAim = Trim(.Item("prjProjectAim").ToString)
                     mstrProjectDependencyNotes = Trim(.Item("prjProjectDependencyNotes").ToString)
-                    mbProjectPlan = IIf(.Item("prjProjectPlan").ToString = CStr(1), True, False)
+                    mbProjectPlan = IIf(.Item("prjProjectPlan").ToString = "1", True, False)
                     mstrProjectPlanFile = .Item("prjProjectPlanFile").ToString
                     mstrProjectOverallRAG = .Item("prjProjectOverallRAG").ToString
                     mstrProjectTimescaleRAG = .Item("prjProjectTimescaleRAG").ToString
                     mstrProjectBudgetRAG = .Item("prjProjectBudgetRAG").ToString
                     mstrProjectQualityRAG = .Item("prjProjectQualityRAG").ToString
                     mstrProjectPriorityFactor = .Item("prjProjectPriorityFactor").ToString
-                    mbProjectEssential = IIf(.Item("prjProjectEssential").ToString = CStr(1), True, False)
+                    mbProjectEssential = IIf(.Item("prjProjectEssential").ToString = "1", True, False)
                     mintProjectTechnicalFactor = IIf(IsNumeric(.Item("prjProjectTechnicalFactor").ToString), .Item("prjProjectTechnicalFactor").ToString, 0)
                     mintProjectImportanceFactor = IIf(IsNumeric(.Item("prjProjectImportanceFactor").ToString), .Item("prjProjectImportanceFactor").ToString, 0)
                     mintProjectRiskFactor = IIf(IsNumeric(.Item("prjProjectRiskFactor").ToString), .Item("prjProjectRiskFactor").ToString, 0)

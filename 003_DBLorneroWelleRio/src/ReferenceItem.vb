@@ -269,11 +269,11 @@ ErrorTrap:
 
         ' The audit entry is written only when a row was saved, stamped with the local clock
         ' rather than server time.
-        strWhatChanged = IIf(CBool(bNewItem), "New Reference item created", "Reference item details updaded")
+        strWhatChanged = IIf(bNewItem, "New Reference item created", "Reference item details updaded")
         strType = IIf(bNewItem, "A", "U")
 
         ' When an item was added, intRefNumber holds the new key here.
-        If bResult Then UpdateAuditTrail("MNT", CInt(intRefNumber), 0, 0, strTableName, strType, strWhatChanged, System.DateTime.Now, intUserID)
+        If bResult Then UpdateAuditTrail("MNT", intRefNumber, 0, 0, strTableName, strType, strWhatChanged, System.DateTime.Now, intUserID)
 
         Update = bResult
 
