@@ -70,10 +70,8 @@ PROC_ERR:
         End If
         Return strValue
 PROC_ERR:
-        Dim strReturn As String
-        strReturn = CStr(False)
         Call ExceptionHandler()
-        Return strReturn
+        Return CStr(False)
     End Function
 
     Private Function GetDatabaseFieldAccess(ByVal strTableName As String, ByVal strFieldName As String, ByVal strPrimaryKey As String) As String

@@ -510,18 +510,12 @@ ErrorTrap:
     ''' are saved under the new key.
     ''' </summary>
     Public Function MinutesUpdate() As Boolean
-        Dim result As Boolean
-        result = ctrlMinutes.Update(mintMeetingSequenceId, mcolMinutes)
-        Return result
+        Return ctrlMinutes.Update(mintMeetingSequenceId, mcolMinutes)
     End Function
     Public Function ActionsUpdate() As Boolean
-        Dim result As Boolean
-        result = ctrlActions.Update(mintMeetingSequenceId, mcolActions)
-        Return result
+        Return ctrlActions.Update(mintMeetingSequenceId, mcolActions)
     End Function
     Public Function DocumentsUpdate() As Boolean
-        Dim result As Boolean
-        result = ctrlDocuments.Update(mintMeetingSequenceId, mcolDocuments)
-        Return result
+        Return ctrlDocuments.Update(mintMeetingSequenceId, mcolDocuments)
     End Function
 End Class

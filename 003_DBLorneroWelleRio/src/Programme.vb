@@ -781,11 +781,7 @@ Err_Handler:
 
         ' Create a new programme.
         ' ==========================================================
-        Dim bOK As Boolean
-
-        bOK = Update(0, True)
-
-        Return (bOK)
+        Return Update(0, True)
 
     End Function
 

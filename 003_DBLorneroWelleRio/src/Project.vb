@@ -959,8 +959,7 @@ ErrorTrap:
     Public Function Add() As Boolean
         ' The id 0 gets past the guard in Update only because bNewItem is True. On success
         ' ProjectId holds the new key.
-        Dim blnAdded As Boolean = Update(0, True)
-        Return blnAdded
+        Return Update(0, True)
     End Function
 
 End Class
