@@ -100,13 +100,13 @@ Err_Handler:
 		Dim sqlDBCmdBuilder As SqlClient.SqlCommandBuilder
 		Dim blnUpdateRec As Boolean
 		Dim dr As DataRow
-		Dim datMaxModifiedDate As Date = Date.MinValue
+		Dim datLastModifiedDate As Date = Date.MinValue
 		Dim datServerDateTimeNow As Date = Now
 		' One audit entry is written per call. Its type, reason id and user come from the last
 		' record that set them, and the type stays empty, with no entry, when no record sets it.
 		Dim strTransType As String = ""
 		Dim intModifiedBy As Integer
-		Dim intReasonValueId As Integer
+		Dim intAuditID As Integer
 		Dim colDeletedIds As New Collection
 		Dim strAuditDescription As String
 		Dim strParameter As String
@@ -147,7 +147,7 @@ Err_Handler:
 						If dr("mtgMeetingId") = objThisRecord.MeetingId Then
 							strTransType = "D"
 							intModifiedBy = objThisRecord.MeetingModifiedBy
-							intReasonValueId = objThisRecord.MeetingId
+							intAuditID = objThisRecord.MeetingId
 							colDeletedIds.Add(objThisRecord.MeetingId)
 							' The row is only marked here. The DELETE is sent by the adapter
 							' Update below.
@@ -180,14 +180,14 @@ Err_Handler:
 				End If
 
 				If blnUpdateRec Then
-					datMaxModifiedDate = Date.MinValue
+					datLastModifiedDate = Date.MinValue
 					If IsDate(dr("mtgMeetingModifiedDate")) Then
-						datMaxModifiedDate = dr("mtgMeetingModifiedDate")
+						datLastModifiedDate = dr("mtgMeetingModifiedDate")
 					End If
 
 					' Example: loaded at 10:00:00 and stored as modified at 10:00:05 gives 5 > 0,
 					' so the save is rejected. An equal or earlier stored time passes.
-					If DateDiff(DateInterval.Second, objThisRecord.RecordRetrievedDate, datMaxModifiedDate) > 0 Then
+					If DateDiff(DateInterval.Second, objThisRecord.RecordRetrievedDate, datLastModifiedDate) > 0 Then
 						MsgBox("Current record has been modified by another user. Please re-apply changes then re-save record.", MsgBoxStyle.Critical, "Lornero welleRio")
 
 						' quit function and return false
@@ -224,7 +224,7 @@ Err_Handler:
 						End If
 
 						intModifiedBy = objThisRecord.MeetingModifiedBy
-						intReasonValueId = objThisRecord.MeetingId
+						intAuditID = objThisRecord.MeetingId
 						' The first 100 characters of the notes appear in the audit text for an
 						' addition.
 						strParameter = Left(objThisRecord.MeetingNotes, 100)
@@ -263,7 +263,7 @@ Err_Handler:
 		End Select
 
 		' Not reached when the concurrency check returns early or an error is raised.
-		If strTransType <> "" Then Call UpdateAuditTrail("MTG", intReferenceId, intReasonValueId, 0, "mtgMeetingMinutes", _
+		If strTransType <> "" Then Call UpdateAuditTrail("MTG", intReferenceId, intAuditID, 0, "mtgMeetingMinutes", _
 							strTransType, strAuditDescription, datServerDateTimeNow, intModifiedBy)
 
 		Return bSuccess
@@ -389,22 +389,22 @@ Err_Handler:
 	''' </summary>
 	Private Function RemoveMeetingAttendeeData(ByVal intMeetingID As Integer) As Boolean
 
-		Dim strDB As String
-		Dim bSucess As Boolean
+		Dim strSQL As String
+		Dim bSuccess As Boolean
 
 		If intMeetingID = Nothing Then
 			Exit Function
 		End If
 
-		strDB = "DELETE FROM mtgMeetingAttendee WHERE mtgMeetingId = " & intMeetingID
+		strSQL = "DELETE FROM mtgMeetingAttendee WHERE mtgMeetingId = " & intMeetingID
 
-		If Not ExecuteDeleteCommand(strDB) Then
-			bSucess = False
+		If Not ExecuteDeleteCommand(strSQL) Then
+			bSuccess = False
 		Else
-			bSucess = True
+			bSuccess = True
 		End If
 
-		Return bSucess
+		Return bSuccess
 
 	End Function
 

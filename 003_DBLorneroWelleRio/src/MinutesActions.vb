@@ -107,7 +107,7 @@ ErrorHandler:
         Dim datDataSet As DataSet = New DataSet()
         Dim strSQL As String
         Dim datDataRow As DataRow
-        Dim datServerDate As Date = Date.MinValue
+        Dim datLastModifiedDate As Date = Date.MinValue
         Dim datModifiedDate As Date = Date.Now
         Dim strUpdateType As String = ""
         Dim strDescription As String
@@ -187,15 +187,15 @@ ErrorHandler:
 
                 If bExists = True Then
                     'Check for concurrency clash
-                    datServerDate = Date.MinValue
+                    datLastModifiedDate = Date.MinValue
                     If IsDate(datDataRow("mtgActionModifiedDate")) Then
-                        datServerDate = datDataRow("mtgActionModifiedDate")
+                        datLastModifiedDate = datDataRow("mtgActionModifiedDate")
                     End If
                     ' The save is rejected when the stored modified time is later than the
                     ' retrieval time. Example: retrieved at 10:00:00 and stored at 10:00:05 gives
                     ' 5, so the save is rejected. Nothing has been written to the database yet, so
                     ' no action from this call is saved and no audit entry is written.
-                    If DateDiff(DateInterval.Second, Action.RecordRetrievedDate, datServerDate) > 0 Then
+                    If DateDiff(DateInterval.Second, Action.RecordRetrievedDate, datLastModifiedDate) > 0 Then
                         'not valid - oher user has modified the record since retrieval
                         MsgBox("Current record has been modified by another user. Please re-apply changes then re-save record.", MsgBoxStyle.Critical, "Lornero welleRio")
                         Return False
@@ -432,16 +432,16 @@ ErrorHandler:
     ''' the statement fails. Errors are shown to the user in a message box.
     ''' </summary>
     Private Function ExecuteDeleteCommand(ByVal strSQL As String) As Boolean
-        Dim cmSQL As OleDbCommand
-        Dim cmSQLsql As SqlCommand
+        Dim cmOleDB As OleDbCommand
+        Dim cmSQL As SqlCommand
 
         If mbAccessDatabase = True Then
             'opens a connection and command object for MS Access
             Try
                 cnOleDB = New OleDbConnection(mstrConn)
                 cnOleDB.Open()
-                cmSQL = New OleDbCommand(strSQL, cnOleDB)
-                cmSQL.ExecuteNonQuery()
+                cmOleDB = New OleDbCommand(strSQL, cnOleDB)
+                cmOleDB.ExecuteNonQuery()
             Catch
                 MsgBox("Error occurred in removing associated benefit measurement details - " & Err.Description, MsgBoxStyle.Critical, "Lornero welleRio")
                 Return False
@@ -453,8 +453,8 @@ ErrorHandler:
             Try
                 cnSQL = New SqlConnection(mstrConn)
                 cnSQL.Open()
-                cmSQLsql = New SqlCommand(strSQL, cnSQL)
-                cmSQLsql.ExecuteNonQuery()
+                cmSQL = New SqlCommand(strSQL, cnSQL)
+                cmSQL.ExecuteNonQuery()
             Catch
                 MsgBox("Error occurred in removing associated benefit measurement details - " & Err.Description, MsgBoxStyle.Critical, "Lornero welleRio")
                 Return False

@@ -729,7 +729,7 @@ ErrorTrap:
         Dim da As OleDbDataAdapter = Nothing
         Dim cb As OleDbCommandBuilder = Nothing
         Dim objSqlDa As SqlClient.SqlDataAdapter = Nothing
-        Dim Cmd As SqlClient.SqlCommandBuilder = Nothing
+        Dim objSqlCb As SqlClient.SqlCommandBuilder = Nothing
         Dim datTimeStamp As Date = Date.MinValue
         Dim rowCurrent As DataRow
         Dim dsProject As New DataSet
@@ -769,7 +769,7 @@ ErrorTrap:
         Else
             cnSQL = New SqlClient.SqlConnection(mstrConn)
             objSqlDa = New SqlClient.SqlDataAdapter(strSQL, cnSQL)
-            Cmd = New SqlClient.SqlCommandBuilder(objSqlDa)
+            objSqlCb = New SqlClient.SqlCommandBuilder(objSqlDa)
             objSqlDa.Fill(dsProject, "prjProject")
         End If
 
