@@ -57,7 +57,7 @@ Public Class ActionComparer
                 'if actions are same part codes (see earlier check)
                 'if the last part of both action codes is a whole number then compare numeric order 
                 If Not Integer.TryParse(strCode1(strCode1.Length - 1), intActionCode1) Or Not Integer.TryParse(strCode2(strCode2.Length - 1), intActionCode2) Then
-                    'not the same last part so retort to normal string checks
+                    'not the same last part so resort to normal string checks
                     If objMinutesAction1.ActionCode < objMinutesAction2.ActionCode Then
                         Return -1
                     End If

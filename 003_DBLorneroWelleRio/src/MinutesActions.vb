@@ -196,7 +196,7 @@ ErrorHandler:
                     ' 5, so the save is rejected. Nothing has been written to the database yet, so
                     ' no action from this call is saved and no audit entry is written.
                     If DateDiff(DateInterval.Second, Action.RecordRetrievedDate, datLastModifiedDate) > 0 Then
-                        'not valid - oher user has modified the record since retrieval
+                        'not valid - other user has modified the record since retrieval
                         MsgBox("Current record has been modified by another user. Please re-apply changes then re-save record.", MsgBoxStyle.Critical, "Lornero welleRio")
                         Return False
                     End If

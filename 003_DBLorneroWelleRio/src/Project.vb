@@ -715,7 +715,7 @@ Public Class Project
 
 ' Any runtime error in Retrieve resumes here and the function returns False.
 ErrorTrap:
-        'An error has occured in the function
+        'An error has occurred in the function
         'Handle it in the standard way
         Retrieve = False
         Call ExceptionHandler()

@@ -80,7 +80,7 @@ Public Class ReferenceItem
 
 #End Region
 
-#Region "Class Initisialise and Kill"
+#Region "Class Initialise and Kill"
     ''' <summary>
     ''' The database type and connection string are used by both Retrieve and Update.
     ''' </summary>
@@ -105,7 +105,7 @@ Public Class ReferenceItem
         Dim dsRetrieve As New DataSet
         Dim bRetrieve As Boolean = False
 
-        'should be overriden in classes
+        'should be overridden in classes
 
         strSQL = ""
 
