@@ -336,8 +336,6 @@ ErrorTrap:
 
         Dim newRow As DataRow
 
-        Dim strWhatChanged As String
-
         Dim strType As String = "U"
         Dim intUserId As Integer
         Dim datModifiedDate As Date = System.DateTime.MinValue

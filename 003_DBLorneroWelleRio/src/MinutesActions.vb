@@ -76,8 +76,7 @@ Public Class MinutesActions
             colSort.Add(MeetingSortAction)
         Next
 
-        Dim MeetingActionComparer As New ActionComparer
-        colSort.Sort(MeetingActionComparer)
+        colSort.Sort(New ActionComparer)
 
         mcol = Nothing
         mcol = New Collection
@@ -98,10 +97,8 @@ ErrorHandler:
     Public Function Update(ByVal intReferenceId As Integer, ByVal Actions As Collection) As Boolean
         Dim Action As New MinutesAction
         Dim bExists As Boolean
-        Dim cmUpd As OleDbCommand
         Dim daUpd As OleDbDataAdapter
         Dim cmBuilder As OleDbCommandBuilder
-        Dim cmUpdSQL As SqlCommand
         Dim daUpdSQL As SqlDataAdapter
         Dim cmBuilderSQL As SqlCommandBuilder
         Dim datDataSet As DataSet = New DataSet()
@@ -278,10 +275,8 @@ ErrorHandler:
     Public Function UpdateActionUpdateData(ByVal intActionId As Integer, ByVal intSequenceId As Integer, ByVal intUserID As Integer, ByVal dtData As DataTable) As Boolean
 
         Dim blnExists As Boolean
-        Dim cmUpd As OleDbCommand
         Dim daUpd As OleDbDataAdapter
         Dim cmBuilder As OleDbCommandBuilder
-        Dim cmUpdSQL As SqlCommand
         Dim daUpdSQL As SqlDataAdapter
         Dim cmBuilderSQL As SqlCommandBuilder
         Dim datDataSet As DataSet = New DataSet()

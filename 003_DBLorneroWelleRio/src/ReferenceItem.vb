@@ -139,7 +139,6 @@ ErrorTrap:
         On Error GoTo ErrorTrap
         Dim strSQL As String
         Dim strIdentityField As String
-        Dim strTable As String
 
         ' Adapters for access and sql server
         Dim daOleDB As OleDb.OleDbDataAdapter
@@ -172,7 +171,6 @@ ErrorTrap:
             Exit Function
         End If
 
-        strTable = strTableName
         ' The key column is the table name plus "Id", so mtgLevel gives mtgLevelId. The item text
         ' column has the table's own name.
         strIdentityField = strTableName & "Id"
