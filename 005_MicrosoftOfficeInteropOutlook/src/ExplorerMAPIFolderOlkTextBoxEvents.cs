@@ -444,9 +444,9 @@ namespace Microsoft.Office.Interop.Outlook
 		/// The cast throws InvalidCastException if the object is not a connection point container.
 		/// No subscription is made until the first add.
 		/// </summary>
-		public ExplorerEvents_EventProvider (System.Object Container_Renamed)
+		public ExplorerEvents_EventProvider (System.Object ConnectionPointContainer)
 		{
-			this.m_ConnectionPointContainer = ((System.Runtime.InteropServices.UCOMIConnectionPointContainer) Container_Renamed);
+			this.m_ConnectionPointContainer = ((System.Runtime.InteropServices.UCOMIConnectionPointContainer) ConnectionPointContainer);
 		}
 		public void Dispose ()
 		{
@@ -616,9 +616,9 @@ namespace Microsoft.Office.Interop.Outlook
 				System.Threading.Monitor.Exit (this);
 			}
 		}
-		public MAPIFolderEvents_12_EventProvider (System.Object Container_Renamed)
+		public MAPIFolderEvents_12_EventProvider (System.Object ConnectionPointContainer)
 		{
-			this.m_ConnectionPointContainer = ((System.Runtime.InteropServices.UCOMIConnectionPointContainer) Container_Renamed);
+			this.m_ConnectionPointContainer = ((System.Runtime.InteropServices.UCOMIConnectionPointContainer) ConnectionPointContainer);
 		}
 		public void Dispose ()
 		{

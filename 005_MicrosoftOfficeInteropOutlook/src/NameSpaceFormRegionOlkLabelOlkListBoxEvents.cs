@@ -194,9 +194,9 @@ namespace Microsoft.Office.Interop.Outlook
 		/// The cast throws InvalidCastException if the object does not implement the connection
 		/// point container interface.
 		/// </summary>
-		public NameSpaceEvents_EventProvider(System.Object ConnectionPointContainer_Renamed)
+		public NameSpaceEvents_EventProvider(System.Object ConnectionPointContainer)
 		{
-			m_ConnectionPointContainer = (System.Runtime.InteropServices.UCOMIConnectionPointContainer)ConnectionPointContainer_Renamed;
+			m_ConnectionPointContainer = (System.Runtime.InteropServices.UCOMIConnectionPointContainer)ConnectionPointContainer;
 		}
 
 		/// <summary>
@@ -380,9 +380,9 @@ namespace Microsoft.Office.Interop.Outlook
 			}
 		}
 
-		public FormRegionEvents_EventProvider(System.Object ConnectionPointContainer_Renamed)
+		public FormRegionEvents_EventProvider(System.Object ConnectionPointContainer)
 		{
-			m_ConnectionPointContainer = (System.Runtime.InteropServices.UCOMIConnectionPointContainer)ConnectionPointContainer_Renamed;
+			m_ConnectionPointContainer = (System.Runtime.InteropServices.UCOMIConnectionPointContainer)ConnectionPointContainer;
 		}
 
 		/// <summary>
@@ -742,9 +742,9 @@ namespace Microsoft.Office.Interop.Outlook
 			}
 		}
 
-		public OlkLabelEvents_EventProvider(System.Object ConnectionPointContainer_Renamed)
+		public OlkLabelEvents_EventProvider(System.Object ConnectionPointContainer)
 		{
-			m_ConnectionPointContainer = (System.Runtime.InteropServices.UCOMIConnectionPointContainer)ConnectionPointContainer_Renamed;
+			m_ConnectionPointContainer = (System.Runtime.InteropServices.UCOMIConnectionPointContainer)ConnectionPointContainer;
 		}
 
 		/// <summary>
