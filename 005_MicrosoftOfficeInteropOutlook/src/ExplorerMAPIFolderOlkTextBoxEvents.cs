@@ -16,15 +16,15 @@ namespace Microsoft.Office.Interop.Outlook
 		// Methods
 		private void Init ()
 		{
-			System.Guid v_CLSID;
+			System.Guid v_IID;
 			// Identifies the source interface whose connection point this provider subscribes to;
 			// the folder provider below uses its own identifier.
-			v_CLSID =  new System.Guid (new byte[] {0x4f, 0x30, 0x6, 0x0, 0x0, 0x0, 0x0, 0x0, 0xc0, 0x0, 0x0, 0x0, 0x0, 0x0, 0x0, 0x46});
-			UCOMIConnectionPoint v_ConnectionPointuncasted = null;
+			v_IID =  new System.Guid (new byte[] {0x4f, 0x30, 0x6, 0x0, 0x0, 0x0, 0x0, 0x0, 0xc0, 0x0, 0x0, 0x0, 0x0, 0x0, 0x0, 0x46});
+			UCOMIConnectionPoint v_ConnectionPoint = null;
 			// If the container has no such connection point, the call throws and m_ConnectionPoint
 			// stays null, so the next add runs Init again.
-			m_ConnectionPointContainer.FindConnectionPoint (ref v_CLSID, out v_ConnectionPointuncasted);
-			m_ConnectionPoint = (System.Runtime.InteropServices.UCOMIConnectionPoint)v_ConnectionPointuncasted;
+			m_ConnectionPointContainer.FindConnectionPoint (ref v_IID, out v_ConnectionPoint);
+			m_ConnectionPoint = (System.Runtime.InteropServices.UCOMIConnectionPoint)v_ConnectionPoint;
 			// The list is created only here, so it exists exactly while a connection point is
 			// held.
 			m_aEventSinkHelpers =  new System.Collections.ArrayList ();
@@ -504,13 +504,13 @@ namespace Microsoft.Office.Interop.Outlook
 		// Methods
 		private void Init ()
 		{
-			System.Guid v_CLSID;
+			System.Guid v_IID;
 			// Selects the folder-move source interface; otherwise Init matches the explorer
 			// provider's.
-			v_CLSID =  new System.Guid (new byte[] {0xf7, 0x30, 0x6, 0x0, 0x0, 0x0, 0x0, 0x0, 0xc0, 0x0, 0x0, 0x0, 0x0, 0x0, 0x0, 0x46});
-			UCOMIConnectionPoint v_ConnectionPointuncasted = null;
-			m_ConnectionPointContainer.FindConnectionPoint (ref v_CLSID, out v_ConnectionPointuncasted);
-			m_ConnectionPoint = (System.Runtime.InteropServices.UCOMIConnectionPoint)v_ConnectionPointuncasted;
+			v_IID =  new System.Guid (new byte[] {0xf7, 0x30, 0x6, 0x0, 0x0, 0x0, 0x0, 0x0, 0xc0, 0x0, 0x0, 0x0, 0x0, 0x0, 0x0, 0x46});
+			UCOMIConnectionPoint v_ConnectionPoint = null;
+			m_ConnectionPointContainer.FindConnectionPoint (ref v_IID, out v_ConnectionPoint);
+			m_ConnectionPoint = (System.Runtime.InteropServices.UCOMIConnectionPoint)v_ConnectionPoint;
 			m_aEventSinkHelpers =  new System.Collections.ArrayList ();
 		}
 		public void add_BeforeItemMove (Microsoft.Office.Interop.Outlook.MAPIFolderEvents_12_BeforeItemMoveEventHandler  value)
