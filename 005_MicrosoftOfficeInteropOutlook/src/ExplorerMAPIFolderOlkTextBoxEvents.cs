@@ -24,7 +24,7 @@ namespace Microsoft.Office.Interop.Outlook
 			// If the container has no such connection point, the call throws and m_ConnectionPoint
 			// stays null, so the next add runs Init again.
 			m_ConnectionPointContainer.FindConnectionPoint (ref v_IID, out v_ConnectionPoint);
-			m_ConnectionPoint = (System.Runtime.InteropServices.UCOMIConnectionPoint)v_ConnectionPoint;
+			m_ConnectionPoint = v_ConnectionPoint;
 			// The list is created only here, so it exists exactly while a connection point is
 			// held.
 			m_aEventSinkHelpers =  new System.Collections.ArrayList ();
@@ -510,7 +510,7 @@ namespace Microsoft.Office.Interop.Outlook
 			v_IID =  new System.Guid (new byte[] {0xf7, 0x30, 0x6, 0x0, 0x0, 0x0, 0x0, 0x0, 0xc0, 0x0, 0x0, 0x0, 0x0, 0x0, 0x0, 0x46});
 			UCOMIConnectionPoint v_ConnectionPoint = null;
 			m_ConnectionPointContainer.FindConnectionPoint (ref v_IID, out v_ConnectionPoint);
-			m_ConnectionPoint = (System.Runtime.InteropServices.UCOMIConnectionPoint)v_ConnectionPoint;
+			m_ConnectionPoint = v_ConnectionPoint;
 			m_aEventSinkHelpers =  new System.Collections.ArrayList ();
 		}
 		public void add_BeforeItemMove (Microsoft.Office.Interop.Outlook.MAPIFolderEvents_12_BeforeItemMoveEventHandler  value)

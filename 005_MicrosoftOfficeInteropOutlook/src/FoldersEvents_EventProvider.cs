@@ -30,7 +30,7 @@ namespace Microsoft.Office.Interop.Outlook
                 UCOMIConnectionPoint tmpConnectionPoint = null;
                 Guid tmpIID = new Guid(0x00063076, 0, 0, 0xc0, 0, 0, 0, 0, 0, 0, 0x46);
                 m_ConnectionPointContainer.FindConnectionPoint(ref tmpIID, out tmpConnectionPoint);
-                m_ConnectionPoint = (UCOMIConnectionPoint)tmpConnectionPoint;
+                m_ConnectionPoint = tmpConnectionPoint;
                 // The list is recreated here because the last remove sets it to null.
                 m_aEventSinkHelpers = new ArrayList();
             }

@@ -73,7 +73,7 @@ namespace Microsoft.Office.Interop.Outlook
 			// Looks up the connection point by the event interface's IID. The byte array must stay
 			// exactly as written.
 			m_ConnectionPointContainer.FindConnectionPoint(ref IID, out RetVal);
-			m_ConnectionPoint = (System.Runtime.InteropServices.UCOMIConnectionPoint)RetVal;
+			m_ConnectionPoint = RetVal;
 			// A fresh list is created here, so sinks from before a full teardown are never mixed
 			// with new ones.
 			m_aEventSinkHelpers = new System.Collections.ArrayList();
@@ -272,7 +272,7 @@ namespace Microsoft.Office.Interop.Outlook
 			0x06, 0x00, 0x00, 0x00, 0x00, 0x00,
 			0xc0, 0x00, 0x00, 0x00, 0x00, 0x00, 0x00, 0x46 });
 			m_ConnectionPointContainer.FindConnectionPoint(ref IID, out RetVal);
-			m_ConnectionPoint = (System.Runtime.InteropServices.UCOMIConnectionPoint)RetVal;
+			m_ConnectionPoint = RetVal;
 			m_aEventSinkHelpers = new System.Collections.ArrayList();
 		}
 
@@ -483,7 +483,7 @@ namespace Microsoft.Office.Interop.Outlook
 			0x06, 0x00, 0x00, 0x00, 0x00, 0x00,
 			0xc0, 0x00, 0x00, 0x00, 0x00, 0x00, 0x00, 0x46 });
 			m_ConnectionPointContainer.FindConnectionPoint(ref IID, out RetVal);
-			m_ConnectionPoint = (System.Runtime.InteropServices.UCOMIConnectionPoint)RetVal;
+			m_ConnectionPoint = RetVal;
 			m_aEventSinkHelpers = new System.Collections.ArrayList();
 		}
 

@@ -55,7 +55,7 @@ namespace Microsoft.Office.Interop.Outlook
 			// fail.
 			Guid tmpIID  = new Guid(new Byte[] {243,48,6,0,0,0,0,0,192,0,0,0,0,0,0,70});
             m_ConnectionPointContainer.FindConnectionPoint(ref tmpIID, out tmpConnectionPoint);
-            m_ConnectionPoint = (UCOMIConnectionPoint)tmpConnectionPoint;
+            m_ConnectionPoint = tmpConnectionPoint;
             m_aEventSinkHelpers = new System.Collections.ArrayList();
         }
 

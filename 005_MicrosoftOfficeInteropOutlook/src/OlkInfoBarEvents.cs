@@ -4,8 +4,8 @@ namespace Microsoft.Office.Interop.Outlook {
     /// same standard ids as the date control's events.
     /// </summary>
     [System.Runtime.InteropServices.GuidAttribute("000672F7-0000-0000-C000-000000000046")]
-    [System.Runtime.InteropServices.TypeLibTypeAttribute(((short)(4096)))]
-    [System.Runtime.InteropServices.InterfaceTypeAttribute(((short)(2)))]
+    [System.Runtime.InteropServices.TypeLibTypeAttribute(4096)]
+    [System.Runtime.InteropServices.InterfaceTypeAttribute(2)]
     [System.Runtime.InteropServices.ComImport()]
     public interface OlkInfoBarEvents {
         

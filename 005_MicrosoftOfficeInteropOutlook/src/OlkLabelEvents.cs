@@ -4,8 +4,8 @@ namespace Microsoft.Office.Interop.Outlook {
     /// signatures as the info bar events.
     /// </summary>
     [System.Runtime.InteropServices.GuidAttribute("000672E5-0000-0000-C000-000000000046")]
-    [System.Runtime.InteropServices.TypeLibTypeAttribute(((short)(4096)))]
-    [System.Runtime.InteropServices.InterfaceTypeAttribute(((short)(2)))]
+    [System.Runtime.InteropServices.TypeLibTypeAttribute(4096)]
+    [System.Runtime.InteropServices.InterfaceTypeAttribute(2)]
     [System.Runtime.InteropServices.ComImport()]
     public interface OlkLabelEvents {
         

@@ -38,7 +38,7 @@ namespace Microsoft.Office.Interop.Outlook
 			// match what the connection point container exposes.
 			Guid tmpIID  = new Guid(new Byte[] {124,48,6,0,0,0,0,0,192,0,0,0,0,0,0,70});
             m_ConnectionPointContainer.FindConnectionPoint(ref tmpIID, out tmpConnectionPoint);
-            m_ConnectionPoint = (UCOMIConnectionPoint)tmpConnectionPoint;
+            m_ConnectionPoint = tmpConnectionPoint;
             m_aEventSinkHelpers = new System.Collections.ArrayList();
         }
 
