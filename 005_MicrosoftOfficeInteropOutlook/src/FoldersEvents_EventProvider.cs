@@ -71,9 +71,9 @@ namespace Microsoft.Office.Interop.Outlook
                     {
                         // Before the first add, or after the last sink was removed, the list is
                         // null and counts as empty.
-                        int intIndex = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
+                        int intCount = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                         int intCounter = 0;
-                        if(0<intIndex)
+                        if(0<intCount)
                         {
                             do
                             {
@@ -87,9 +87,9 @@ namespace Microsoft.Office.Interop.Outlook
                                     // throws the sink is no longer tracked.
                                     m_aEventSinkHelpers.RemoveAt(intCounter);
                                     m_ConnectionPoint.Unadvise(tmpSinkHelper.m_dwCookie);
-                                    // intIndex is the count taken before RemoveAt, so 1 here means
+                                    // intCount is the count taken before RemoveAt, so 1 here means
                                     // the list is now empty and the connection point is released.
-                                    if(intIndex <= 1)
+                                    if(intCount <= 1)
                                     {
                                         Marshal.ReleaseComObject(m_ConnectionPoint);
                                         m_ConnectionPoint = null;
@@ -100,7 +100,7 @@ namespace Microsoft.Office.Interop.Outlook
                                     break;
                                 }
                                 ++intCounter;
-                            } while(intCounter < intIndex);
+                            } while(intCounter < intCount);
                         }
                     }
                     finally
@@ -142,9 +142,9 @@ namespace Microsoft.Office.Interop.Outlook
                     {
                         // Same rules as FolderRemove; only sinks holding a FolderChange delegate
                         // can match.
-                        int intIndex = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
+                        int intCount = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                         int intCounter = 0;
-                        if(0<intIndex)
+                        if(0<intCount)
                         {
                             do
                             {
@@ -158,7 +158,7 @@ namespace Microsoft.Office.Interop.Outlook
                                     // Sinks of all three events share one list, so the connection
                                     // point is released only when the last sink of any kind
                                     // leaves.
-                                    if(intIndex <= 1)
+                                    if(intCount <= 1)
                                     {
                                         Marshal.ReleaseComObject(m_ConnectionPoint);
                                         m_ConnectionPoint = null;
@@ -167,7 +167,7 @@ namespace Microsoft.Office.Interop.Outlook
                                     break;
                                 }
                                 ++intCounter;
-                            } while(intCounter < intIndex);
+                            } while(intCounter < intCount);
                         }
                     }
                     finally
@@ -207,9 +207,9 @@ namespace Microsoft.Office.Interop.Outlook
                     {
                         // Same rules as FolderRemove; only sinks holding a FolderAdd delegate can
                         // match.
-                        int intIndex = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
+                        int intCount = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                         int intCounter = 0;
-                        if(0<intIndex)
+                        if(0<intCount)
                         {
                             do
                             {
@@ -218,7 +218,7 @@ namespace Microsoft.Office.Interop.Outlook
                                 {
                                     m_aEventSinkHelpers.RemoveAt(intCounter);
                                     m_ConnectionPoint.Unadvise(tmpSinkHelper.m_dwCookie);
-                                    if(intIndex <= 1)
+                                    if(intCount <= 1)
                                     {
                                         Marshal.ReleaseComObject(m_ConnectionPoint);
                                         m_ConnectionPoint = null;
@@ -227,7 +227,7 @@ namespace Microsoft.Office.Interop.Outlook
                                     break;
                                 }
                                 ++intCounter;
-                            } while(intCounter < intIndex);
+                            } while(intCounter < intCount);
                         }
                     }
                     finally
