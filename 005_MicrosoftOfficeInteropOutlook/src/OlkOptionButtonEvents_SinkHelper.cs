@@ -63,10 +63,10 @@ namespace Microsoft.Office.Interop.Outlook
                 m_KeyUpDelegate(ref keycode, shift);
         }
 
-        public void KeyPress(ref int keycode)
+        public void KeyPress(ref int keyAscii)
         {
             if (null != m_KeyPressDelegate)
-                m_KeyPressDelegate(ref keycode);
+                m_KeyPressDelegate(ref keyAscii);
         }
 
         public void KeyDown(ref int keycode, OlShiftState shift)
