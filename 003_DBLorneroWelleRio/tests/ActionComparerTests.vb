@@ -1,4 +1,4 @@
-' D8: ActionComparer orders codes by prefix, then by the number after the last "/".
+' ActionComparer orders codes by prefix, then by the number after the last "/".
 Public Class ActionComparerTests
 
     Private Shared Function Sorted(ParamArray strCodes() As String) As String

@@ -1,4 +1,4 @@
-' D1: DataHandler reads, the mntConfiguration field update with its audit row, and a script run.
+' DataHandler reads, the mntConfiguration field update with its audit row, and a script run.
 Public Class DataHandlerTests
     Inherits StandInTest
 

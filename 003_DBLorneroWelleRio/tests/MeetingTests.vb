@@ -1,4 +1,4 @@
-' D4 and D5: a meeting sequence with its minutes, actions and documents, saved through
+' A meeting sequence with its minutes, actions and documents, saved through
 ' MeetingSequence and its child classes, read back, edited, and refused over a later save.
 Public Class MeetingTests
     Inherits StandInTest

@@ -1,4 +1,4 @@
-' D2 and D3: programmes and projects added (identity read back), retrieved and updated, and the
+' Programmes and projects added (identity read back), retrieved and updated, and the
 ' refusal of a programme save over another user's later change.
 Public Class ProgrammeProjectTests
     Inherits StandInTest

@@ -1,4 +1,4 @@
-' D6: Task and oTasks against tskTaskList. D7: ReferenceItem on a reference table made for the test.
+' Task and oTasks against tskTaskList, and ReferenceItem on a reference table made for the test.
 Public Class TaskAndReferenceTests
     Inherits StandInTest
 
