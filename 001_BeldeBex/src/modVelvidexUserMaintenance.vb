@@ -59,7 +59,7 @@ Module modVelvidexUserMaintenance
 		
 		If arrProcess.Length > 1 Then
 			CheckAppDuplication = False
-			MsgBox("Application is already running on this PC." & vbCrLf & vbCrLf & "Check Windows Task Manager for details if required.", 48, mstrMessageCaption)
+			MsgBox("Application is already running on this PC." & vbCrLf & vbCrLf & "Check Windows Task Manager for details if required.", MsgBoxStyle.Exclamation, mstrMessageCaption)
 		Else
 			CheckAppDuplication = True
 		End If
@@ -155,7 +155,7 @@ Module modVelvidexUserMaintenance
 			
 			strMessage = strMessage & vbNewLine & "Software version is single-user access only."
 			
-			MsgBox(strMessage, 48, mstrMessageCaption)
+			MsgBox(strMessage, MsgBoxStyle.Exclamation, mstrMessageCaption)
 		End If
 
 	End Function
@@ -180,7 +180,7 @@ Module modVelvidexUserMaintenance
 		End If
 		
 		If GetDataSet(objDS, strSQL, mstrCurrentUserName) = False Then
-			MsgBox("Application cannot continue due to database connection problems.", 16, mstrMessageCaption)
+			MsgBox("Application cannot continue due to database connection problems.", MsgBoxStyle.Critical, mstrMessageCaption)
 			CheckUserTable = False
 			Exit Function
 		End If
@@ -195,11 +195,11 @@ Module modVelvidexUserMaintenance
 					strDisabled = objDR("mntUserDisabled").ToString
 
 					If strAccess <> "0" Then
-						MsgBox("User must have welleRio administrator privileges to access the User Maintenance module.", 48, mstrMessageCaption)
+						MsgBox("User must have welleRio administrator privileges to access the User Maintenance module.", MsgBoxStyle.Exclamation, mstrMessageCaption)
 						CheckUserTable = False
 						Exit Function
 					ElseIf strDisabled = "1" Then
-						MsgBox("User account has been disabled.", 48, mstrMessageCaption)
+						MsgBox("User account has been disabled.", MsgBoxStyle.Exclamation, mstrMessageCaption)
 						CheckUserTable = False
 						Exit Function
 					ElseIf strPassword = mstrCurrentPassword Then
@@ -215,9 +215,9 @@ Module modVelvidexUserMaintenance
 		End With
 		
 		If blnGetResults Then
-			MsgBox("Incorrect password details entered.", 48, mstrMessageCaption)
+			MsgBox("Incorrect password details entered.", MsgBoxStyle.Exclamation, mstrMessageCaption)
 		Else
-			MsgBox("Unrecognised user details entered.", 48, mstrMessageCaption)
+			MsgBox("Unrecognised user details entered.", MsgBoxStyle.Exclamation, mstrMessageCaption)
 		End If
 		
 		objDS.Dispose()
@@ -248,7 +248,7 @@ Module modVelvidexUserMaintenance
 				objRXR = New XmlTextReader(mstrApplicationPath & "WelleRioConfiguration.xml")
 				objRXR.Read()
 			Catch
-				MsgBox("Could not load the welleRio configuration file." & vbCrLf & "Unable to proceed with the application.", 48, mstrMessageCaption)
+				MsgBox("Could not load the welleRio configuration file." & vbCrLf & "Unable to proceed with the application.", MsgBoxStyle.Exclamation, mstrMessageCaption)
 				PopulateConfigParameters = False
 				Exit Function
 			End Try
@@ -387,7 +387,7 @@ DAL_R_Error:
 	Public Sub ExceptionHandler()
 		Dim strError As String
 		strError = "An error has occurred : " & Err.Description & " " & Err.Source
-		MsgBox(strError, 16, mstrMessageCaption)
+		MsgBox(strError, MsgBoxStyle.Critical, mstrMessageCaption)
 		Call ApplicationLogEntry(strError)
 	End Sub
 	
@@ -667,7 +667,7 @@ BLL_FRC_Error:
 		strSQL = "SELECT * FROM mntConfiguration"
 		
 		If GetDataSet(objDS, strSQL) = False Then
-			MsgBox("Application cannot continue due to database connection problems.", 16, mstrMessageCaption)
+			MsgBox("Application cannot continue due to database connection problems.", MsgBoxStyle.Critical, mstrMessageCaption)
 			GetDatabaseParameters = False
 			Exit Function
 		End If
@@ -690,7 +690,7 @@ BLL_FRC_Error:
 		ElseIf strVersion = strCurrentVersion Then
 			GetDatabaseParameters = True
 		Else
-			MsgBox("Application cannot continue due to a database / executable version conflict.", 16, mstrMessageCaption)
+			MsgBox("Application cannot continue due to a database / executable version conflict.", MsgBoxStyle.Critical, mstrMessageCaption)
 			GetDatabaseParameters = False
 		End If
 		
@@ -699,7 +699,7 @@ BLL_FRC_Error:
 		Exit Function
 		
 SSC_GDP_Error: 
-		MsgBox("Application cannot continue due to database configuration file problems.", 16, mstrMessageCaption)
+		MsgBox("Application cannot continue due to database configuration file problems.", MsgBoxStyle.Critical, mstrMessageCaption)
 		GetDatabaseParameters = False
 	End Function
 	
