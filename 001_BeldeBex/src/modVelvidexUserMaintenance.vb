@@ -72,12 +72,12 @@ Module modVelvidexUserMaintenance
 		Dim CommandLine As String
 		Dim PasswordsFound As Boolean
 		Dim ArgValue As String
-		Dim UserPassword As String
+		Dim UserId As String
 		Dim strCommandValue As String
 		Dim varSubLine As String
 		Dim aryCommands() As String
 		
-		UserPassword = ""
+		UserId = ""
 		ArgValue = ""
 		GetCommandLineDetails = False
 		strCommandValue = Space(1)
@@ -89,7 +89,7 @@ Module modVelvidexUserMaintenance
 		For Each varSubLine In aryCommands
 			ArgSwitchPosition = InStr(varSubLine, "/user=")
 			If ArgSwitchPosition <> 0 Then
-				UserPassword = Mid(varSubLine, ArgSwitchPosition + 6)
+				UserId = Mid(varSubLine, ArgSwitchPosition + 6)
 			End If
 		Next varSubLine
 		
@@ -103,7 +103,7 @@ Module modVelvidexUserMaintenance
 		Next varSubLine
 
 		If PasswordsFound = True Then
-			mstrCurrentUserId = UserPassword
+			mstrCurrentUserId = UserId
 			mstrCurrentPassword = ArgValue
 			
 			GetCommandLineDetails = True
