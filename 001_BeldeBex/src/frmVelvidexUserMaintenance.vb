@@ -57,13 +57,13 @@ Public Class frmVelvidexUserMaintenance
 		Dim strSQL As String
         Dim objLVItem As System.Windows.Forms.ListViewItem
         Dim objRecord As DataRow
-		Dim mstrUserId As String
+		Dim strUserId As String
 		Dim strTemp As String
-		Dim mstrSurname As String
-		Dim mstrForename As String
+		Dim strSurname As String
+		Dim strForename As String
 		Dim strAccessLevel As String
-		Dim strDisabled As String
-		Dim blnOK As Boolean
+		Dim strRestricted As String
+		Dim blnDisabled As Boolean
 		
         rsData = New DataSet
 
@@ -78,7 +78,7 @@ Public Class frmVelvidexUserMaintenance
             If rsData.Tables.Count > 0 Then
                 For Each objRecord In rsData.Tables(0).Rows
 
-                    mstrUserId = objRecord.Item("mntUserId").ToString
+                    strUserId = objRecord.Item("mntUserId").ToString
                     strTemp = objRecord.Item("mntUserAccess").ToString
                     ' Access code "0" shows Administrator and "2" shows Read Only. Any other
                     ' value, including null, shows General.
@@ -87,33 +87,33 @@ Public Class frmVelvidexUserMaintenance
                     If strTemp = "2" Then
                         strAccessLevel = "Read Only"
                     End If
-                    strDisabled = objRecord.Item("mntUserLevel").ToString
+                    strRestricted = objRecord.Item("mntUserLevel").ToString
                     ' Only a level of "1" shows Restricted. Everything else, null included, shows
                     ' Unrestricted.
-                    strDisabled = VB.IIf(strDisabled = "1", "Restricted", "Unrestricted")
+                    strRestricted = VB.IIf(strRestricted = "1", "Restricted", "Unrestricted")
 
                     ' A null or missing flag reads as "" and so shows "No", which means the user
                     ' counts as active towards the licence.
-                    blnOK = VB.IIf(objRecord.Item("mntUserDisabled").ToString = "1", True, False)
-                    mstrSurname = objRecord.Item("mntPersonSurname").ToString
-                    mstrForename = objRecord.Item("mntPersonForenames").ToString
+                    blnDisabled = VB.IIf(objRecord.Item("mntUserDisabled").ToString = "1", True, False)
+                    strSurname = objRecord.Item("mntPersonSurname").ToString
+                    strForename = objRecord.Item("mntPersonForenames").ToString
                     ' User id 1 always shows "n/a" for its names, whatever personnel row it has.
                     ' UserEdit reapplies this after an edit.
-                    If mstrUserId = "1" Then
-                        mstrSurname = "n/a"
-                        mstrForename = "n/a"
+                    If strUserId = "1" Then
+                        strSurname = "n/a"
+                        strForename = "n/a"
                     End If
 
                     objLVItem = Nothing '-- Dimension to Nothing, to remove private references
                     objLVItem = New System.Windows.Forms.ListViewItem(objRecord.Item("mntUsername").ToString)
                     ' The user id is kept in Tag as a string. UserEdit turns a non-numeric Tag
                     ' into 0 before loading the details.
-                    objLVItem.Tag = mstrUserId '-- User ID
-                    objLVItem.SubItems.Add(mstrSurname) '-- Surname
-                    objLVItem.SubItems.Add(mstrForename) '-- Forename
+                    objLVItem.Tag = strUserId '-- User ID
+                    objLVItem.SubItems.Add(strSurname) '-- Surname
+                    objLVItem.SubItems.Add(strForename) '-- Forename
                     objLVItem.SubItems.Add(strAccessLevel)
-                    objLVItem.SubItems.Add(strDisabled)
-                    objLVItem.SubItems.Add(VB.IIf(blnOK = True, "Yes", "No"))
+                    objLVItem.SubItems.Add(strRestricted)
+                    objLVItem.SubItems.Add(VB.IIf(blnDisabled = True, "Yes", "No"))
                     lvwUserSelect.Items.Add(objLVItem)
                 Next objRecord
             End If
@@ -152,7 +152,7 @@ PopulateSearchList_Error:
 	Private Sub UserEdit()
 		
         Dim objLVItem As System.Windows.Forms.ListViewItem
-        Dim sUserId As Integer
+        Dim intUserId As Integer
 		Dim frmUserDetails As frmVelvidexUserDetails
 		Dim frmUD As frmVelvidexUserDetails
 
@@ -184,8 +184,8 @@ PopulateSearchList_Error:
 		
 		objLVItem = lvwUserSelect.SelectedItems(0)
 		
-		sUserId = VB.IIf(IsNumeric(objLVItem.Tag) = True, objLVItem.Tag, 0)
-		Call frmUserDetails.PopulateData(sUserId, False)
+		intUserId = VB.IIf(IsNumeric(objLVItem.Tag) = True, objLVItem.Tag, 0)
+		Call frmUserDetails.PopulateData(intUserId, False)
 
 		frmUserDetails.ShowDialog()
 		frmUD = frmUserDetails
@@ -200,7 +200,7 @@ PopulateSearchList_Error:
 			objLVItem.SubItems(4).Text = VB.IIf(frmUD.chkRestricted.Checked = True, "Restricted", "Unrestricted")
 			objLVItem.SubItems(5).Text = VB.IIf(frmUD.chkDisabled.Checked = True, "Yes", "No")
 			' resetting names to rollover on admin user
-			If sUserId = 1 Then
+			If intUserId = 1 Then
 				objLVItem.SubItems(1).Text = "n/a"
 				objLVItem.SubItems(2).Text = "n/a"
 			End If
