@@ -154,7 +154,6 @@ PopulateSearchList_Error:
         Dim objLVItem As System.Windows.Forms.ListViewItem
         Dim intUserId As Integer
 		Dim frmUserDetails As frmVelvidexUserDetails
-		Dim frmUD As frmVelvidexUserDetails
 
 		frmUserDetails = New frmVelvidexUserDetails
 		
@@ -188,24 +187,22 @@ PopulateSearchList_Error:
 		Call frmUserDetails.PopulateData(intUserId, False)
 
 		frmUserDetails.ShowDialog()
-		frmUD = frmUserDetails
 		
 		' The row is only rewritten when the details form reports a change. Cancelling leaves it
 		' as it was.
-		If frmUD.UserModified = True Then
-			objLVItem.Text = frmUD.txtUsername.Text 
-			objLVItem.SubItems(1).Text = frmUD.txtSurname.Text
-			objLVItem.SubItems(2).Text = frmUD.txtForenames.Text
-			objLVItem.SubItems(3).Text = frmUD.cboAccessLevel.Text
-			objLVItem.SubItems(4).Text = VB.IIf(frmUD.chkRestricted.Checked = True, "Restricted", "Unrestricted")
-			objLVItem.SubItems(5).Text = VB.IIf(frmUD.chkDisabled.Checked = True, "Yes", "No")
+		If frmUserDetails.UserModified = True Then
+			objLVItem.Text = frmUserDetails.txtUsername.Text 
+			objLVItem.SubItems(1).Text = frmUserDetails.txtSurname.Text
+			objLVItem.SubItems(2).Text = frmUserDetails.txtForenames.Text
+			objLVItem.SubItems(3).Text = frmUserDetails.cboAccessLevel.Text
+			objLVItem.SubItems(4).Text = VB.IIf(frmUserDetails.chkRestricted.Checked = True, "Restricted", "Unrestricted")
+			objLVItem.SubItems(5).Text = VB.IIf(frmUserDetails.chkDisabled.Checked = True, "Yes", "No")
 			' resetting names to rollover on admin user
 			If intUserId = 1 Then
 				objLVItem.SubItems(1).Text = "n/a"
 				objLVItem.SubItems(2).Text = "n/a"
 			End If
 		End If
-        frmUD = Nothing
         frmUserDetails.Dispose()
         frmUserDetails = Nothing
 
@@ -225,7 +222,6 @@ PROC_ERR:
         Dim objLVItem As System.Windows.Forms.ListViewItem
         Dim strResponse As String
 		Dim frmUserDetails As frmVelvidexUserDetails
-        Dim frmUD As frmVelvidexUserDetails
 
         frmUserDetails = New frmVelvidexUserDetails
 
@@ -254,23 +250,21 @@ PROC_ERR:
 		Call frmUserDetails.PopulateData(0, True)
 
 		frmUserDetails.ShowDialog()
-		frmUD = frmUserDetails
 		
 		' The new row is added without re-sorting, so it stays at the bottom until a column is
 		' clicked.
-		If frmUD.UserModified = True Then
-            objLVItem = New System.Windows.Forms.ListViewItem(frmUD.txtUsername.Text)
+		If frmUserDetails.UserModified = True Then
+            objLVItem = New System.Windows.Forms.ListViewItem(frmUserDetails.txtUsername.Text)
 			' The new row's Tag takes the id shown on the details form, matching the Tag set when
 			' loading.
-			objLVItem.Tag = frmUD.txtUserId.Text
-			objLVItem.SubItems.Add(frmUD.txtSurname.Text)
-			objLVItem.SubItems.Add(frmUD.txtForenames.Text)
-			objLVItem.SubItems.Add(frmUD.cboAccessLevel.Text)
-			objLVItem.SubItems.Add(VB.IIf(frmUD.chkRestricted.Checked = True, "Restricted", "Unrestricted"))
-			objLVItem.SubItems.Add(VB.IIf(frmUD.chkDisabled.Checked = True, "Yes", "No"))
+			objLVItem.Tag = frmUserDetails.txtUserId.Text
+			objLVItem.SubItems.Add(frmUserDetails.txtSurname.Text)
+			objLVItem.SubItems.Add(frmUserDetails.txtForenames.Text)
+			objLVItem.SubItems.Add(frmUserDetails.cboAccessLevel.Text)
+			objLVItem.SubItems.Add(VB.IIf(frmUserDetails.chkRestricted.Checked = True, "Restricted", "Unrestricted"))
+			objLVItem.SubItems.Add(VB.IIf(frmUserDetails.chkDisabled.Checked = True, "Yes", "No"))
 			lvwUserSelect.Items.Add(objLVItem)
 		End If
-        frmUD = Nothing
         frmUserDetails.Dispose()
         frmUserDetails = Nothing
 
@@ -305,7 +299,6 @@ PROC_ERR:
         
         Dim objLVItem As System.Windows.Forms.ListViewItem
         Dim frmUserOutlookImport As frmVelvidexUserOutlookImport
-        Dim frmUD As frmVelvidexUserOutlookImport
 
         frmUserOutlookImport = New frmVelvidexUserOutlookImport
 
@@ -323,14 +316,12 @@ PROC_ERR:
         Call frmUserOutlookImport.PopulateData()
 
         frmUserOutlookImport.ShowDialog()
-        frmUD = frmUserOutlookImport
 
-        If frmUD.UsersCreated > 0 Then
+        If frmUserOutlookImport.UsersCreated > 0 Then
             ' PopulateSearchList appends rows, so the list is cleared first to avoid duplicates.
             lvwUserSelect.Items.Clear()
             Call PopulateSearchList()
         End If
-        frmUD = Nothing
         frmUserOutlookImport.Dispose()
         frmUserOutlookImport = Nothing
 
