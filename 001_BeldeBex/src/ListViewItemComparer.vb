@@ -87,7 +87,6 @@ Public Class ListViewItemComparer
             If mintSpecialSort <> 0 Then
                 Dim strTempX, strTempY As String
                 Dim strNoX, strNoY As String
-                Dim objSortNoX, objSortNoY As Object
                 Dim strSort As String
 
                 Select Case mintSpecialSort
@@ -109,17 +108,17 @@ Public Class ListViewItemComparer
                         objListItemX.SubItems(mintcol).Text = strNoX
 
                         strTempY = objListItemY.SubItems(mintcol).Text
-                        objSortNoY = "0"
+                        strNoY = "0"
                         If Left(strTempY, 1) = "G" Then
-                            objSortNoY = "1"
+                            strNoY = "1"
                         End If
                         If Left(strTempY, 1) = "A" Then
-                            objSortNoY = "2"
+                            strNoY = "2"
                         End If
                         If Left(strTempY, 1) = "R" Then
-                            objSortNoY = "3"
+                            strNoY = "3"
                         End If
-                        objListItemY.SubItems(mintcol).Text = objSortNoY
+                        objListItemY.SubItems(mintcol).Text = strNoY
 
                         ' The cells hold the rank only for this comparison. Both get their
                         ' original text back on the next lines, X last: when an item is compared
@@ -146,17 +145,17 @@ Public Class ListViewItemComparer
                         objListItemX.SubItems(mintcol).Text = strNoX
 
                         strTempY = objListItemY.SubItems(mintcol).Text
-                        objSortNoY = "0"
+                        strNoY = "0"
                         If Left(strTempY, 1) = "L" Then
-                            objSortNoY = "1"
+                            strNoY = "1"
                         End If
                         If Left(strTempY, 1) = "M" Then
-                            objSortNoY = "2"
+                            strNoY = "2"
                         End If
                         If Left(strTempY, 1) = "H" Then
-                            objSortNoY = "3"
+                            strNoY = "3"
                         End If
-                        objListItemY.SubItems(mintcol).Text = objSortNoY
+                        objListItemY.SubItems(mintcol).Text = strNoY
 
                         intReturnVal = Decimal.Compare(CDec(objListItemX.SubItems(mintcol).Text), CDec(objListItemY.SubItems(mintcol).Text))
 
