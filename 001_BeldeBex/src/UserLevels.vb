@@ -70,7 +70,7 @@ Public Class UserLevels
                         datNewRow = Nothing
                         datNewRow = datTempSet.Tables(0).NewRow()
 
-                        datNewRow("mntUserId") = CInt(intUserID)
+                        datNewRow("mntUserId") = intUserID
                         datNewRow("mntUserAccessType") = datRow("mntUserAccessType")
                         datNewRow("mntUserAccessItemId") = datRow("mntUserAccessItemId")
                         ' Every inserted row gets these same table and level values. Only the

@@ -766,10 +766,7 @@ SSC_GDP_Error:
 	End Function
 	
 	Public Function ServerDateTime() As Date
-		Dim datCurrent As Date
-		
-		datCurrent = Now
-		ServerDateTime = datCurrent
+		ServerDateTime = Now
 		
 	End Function
 	
