@@ -126,7 +126,7 @@ Public Class User
         'Purpose : Retrieves a single record from the database and
         '         : assign values to the class properties.
         '
-        On Error GoTo L0
+        On Error GoTo RetrieveErr
 
         Dim dsData As DataSet
         Dim drData As DataRow
@@ -167,7 +167,7 @@ Public Class User
 
         Return bFound
 
-L0:
+RetrieveErr:
         bFound = False
         ExceptionHandler()
         Return bFound
@@ -193,7 +193,7 @@ L0:
         ' Purpose : Updates the current property values into
         '           the database
         '
-        On Error GoTo L0
+        On Error GoTo UpdateErr
         Dim cmdBuilder As OleDb.OleDbCommandBuilder
         Dim da As OleDb.OleDbDataAdapter
         Dim cmdSqlBuilder As Data.SqlClient.SqlCommandBuilder
@@ -275,7 +275,7 @@ L0:
 
         Return bFlag
 
-L0:
+UpdateErr:
         bFlag = False
         ExceptionHandler()
         Return bFlag
