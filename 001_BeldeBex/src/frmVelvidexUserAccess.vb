@@ -70,10 +70,10 @@ Public Class frmVelvidexUserAccess
         Dim strCurrentOrgID As String
         Dim nCount As Integer
         Dim bRootNodeAdded As Boolean = False
-        Dim bStruceEnd As Boolean = False
+        Dim bStructureEnd As Boolean = False
         Dim bIncludeSubProgProjects As Boolean
         Dim bIncludeInitiative As Boolean
-        Dim strTempOrgid As String
+        Dim strParentProgId As String
         Dim DsTemp As DataSet
 
         '---- Get organisation structure from the database ----
@@ -95,7 +95,7 @@ Public Class frmVelvidexUserAccess
             ' example, with root A, B under A and C under B, pass 2 adds B, and also adds C if C
             ' comes after B in name order; otherwise pass 3 adds C. Rows whose parent never
             ' appears in the tree are left out.
-            While bStruceEnd = False
+            While bStructureEnd = False
 
                 For Each dtRow In dsOrg.Tables(0).Rows
                     strOrgID = dtRow.Item("orgOrganisationId").ToString()
@@ -210,12 +210,12 @@ Public Class frmVelvidexUserAccess
                 strText = dtRow.Item("prgProgrammeName").ToString()
                 strCode = dtRow.Item("prgProgrammeCode").ToString()
                 strOrgParentOrgId = dtRow.Item("prgProgParentOrgID").ToString()
-                strTempOrgid = dtRow.Item("prgProgParentProgID").ToString()
+                strParentProgId = dtRow.Item("prgProgParentProgID").ToString()
                 bDisabled = IIf(dtRow.Item("prgProgDisabled").ToString() = "1", True, False)
                 bIncludeSubProgProjects = IIf(dtRow.Item("prgProgSubProgramme").ToString() = "1", True, False)
 
                 'Entity maintenance must stop at programme level so if the parent and sub programme have been disabled then default value
-                If bIncludeSubProgProjects = True AndAlso (strTempOrgid = "0" Or strTempOrgid = "") Then
+                If bIncludeSubProgProjects = True AndAlso (strParentProgId = "0" Or strParentProgId = "") Then
                     bIncludeSubProgProjects = False
                 End If
 
@@ -267,17 +267,17 @@ Public Class frmVelvidexUserAccess
 
                     strOrgParentOrgId = dtRow.Item("prgProgParentOrgID").ToString() 'Not used for subprogramme
 
-                    strTempOrgid = dtRow.Item("prgProgParentProgID").ToString()
+                    strParentProgId = dtRow.Item("prgProgParentProgID").ToString()
                     bIncludeSubProgProjects = IIf(dtRow.Item("prgProgSubProgramme").ToString() = "1", True, False)
                     bDisabled = IIf(dtRow.Item("prgProgDisabled").ToString() = "1", True, False)
 
                     If bIncludeSubProgProjects = True And bDisabled = False Then
                         'Retrieve orgid for Programme
-                        If Not (strTempOrgid = "0" Or strTempOrgid = "") Then
+                        If Not (strParentProgId = "0" Or strParentProgId = "") Then
                             ' Find the node in the treeview that has the level one lower than this level
                             ' So, find the node in the treeview that has an organisation level one lower
                             ' than this programme - to add this programme as a child of this organisation node.
-                            strParentLevel = "PG" & strTempOrgid 'PG1 = orgid 1
+                            strParentLevel = "PG" & strParentProgId 'PG1 = orgid 1
                             bFound = False
 
                             FindTreeNode(tvwStructure, tnRootNode, strParentLevel, bFound)
@@ -322,7 +322,7 @@ Public Class frmVelvidexUserAccess
                 strText = dtRow.Item("prjProjectName").ToString()
                 strCode = dtRow.Item("prjProjectCode").ToString()
                 strOrgParentOrgId = dtRow.Item("prjProjectParentOrgID").ToString()
-                strTempOrgid = dtRow.Item("prjProjectParentProgID").ToString()
+                strParentProgId = dtRow.Item("prjProjectParentProgID").ToString()
                 strParentLevel = dtRow.Item("prjProjectParentProjectID").ToString()
                 bIncludeInitiative = IIf(dtRow.Item("prjProjectInitiative").ToString = "1", True, False)
                 bDisabled = IIf(dtRow.Item("prjProjectDisabled").ToString = "1", True, False)
@@ -357,8 +357,8 @@ Public Class frmVelvidexUserAccess
 
                     ' Parent precedence: the programme if set, otherwise the organisation,
                     ' otherwise the OR1 node. A parent organisation of 0 also maps to OR1.
-                    If strTempOrgid <> "0" And strTempOrgid <> "" Then     'If programme parent then assign parent programme id
-                        strParentLevel = "PG" & strTempOrgid
+                    If strParentProgId <> "0" And strParentProgId <> "" Then     'If programme parent then assign parent programme id
+                        strParentLevel = "PG" & strParentProgId
                     End If
                     If strParentLevel = "" AndAlso strOrgParentOrgId <> "" Then
                         strParentLevel = "OR" & strOrgParentOrgId       'if no programme parent then assign parent org id
