@@ -1,8 +1,8 @@
-' Job J8: the Outlook import dialog lists the contacts of the Outlook stand-in's contacts file, and
+' The Outlook import dialog lists the contacts of the Outlook stand-in's contacts file, and
 ' Import Selected creates a person and a user for each, unless an e-mail address is already known.
 
 Public Class OutlookImportTests
-    Inherits JobFixture
+    Inherits UserMaintenanceFixture
 
     Private ReadOnly mstrContacts As String = Path.GetTempFileName()
 

@@ -1,7 +1,7 @@
-' Jobs J6 and J7: selecting a personnel record for a user, and adding or editing personnel.
+' Selecting a personnel record for a user, and adding or editing personnel.
 
 Public Class PersonnelTests
-    Inherits JobFixture
+    Inherits UserMaintenanceFixture
 
     <Fact>
     Public Sub SelectRefusesAPersonWhoAlreadyHasAUser()

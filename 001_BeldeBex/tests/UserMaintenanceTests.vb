@@ -1,8 +1,7 @@
-' Jobs J1 to J5, J9 and J10 of User Maintenance, through the forms' own handlers, and the rules of
-' start-up that they rest on (J0).
+' User Maintenance, through the forms' own handlers, and the rules of start-up that it rests on.
 
 Public Class UserMaintenanceTests
-    Inherits JobFixture
+    Inherits UserMaintenanceFixture
 
     Private Shared Function RowTexts(ByVal lvw As ListView) As String()
         Return lvw.Items.Cast(Of ListViewItem)().Select(Function(i) String.Join("|", i.SubItems.Cast(Of ListViewItem.ListViewSubItem)().Select(Function(s) s.Text))).ToArray()

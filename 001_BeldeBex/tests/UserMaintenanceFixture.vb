@@ -1,7 +1,7 @@
 ' Starts the SQL Server stand-in with test users, persons and an organisation structure, then sets the
 ' globals that start-up sets behind the licence check, as Sub Main leaves them.
 
-Public MustInherit Class JobFixture
+Public MustInherit Class UserMaintenanceFixture
     Implements IDisposable
 
     Protected ReadOnly Database As New SqlStandIn()
