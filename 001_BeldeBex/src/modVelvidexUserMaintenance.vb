@@ -364,23 +364,23 @@ DAL_R_Error:
 		ExceptionHandler()
 	End Function
 	
-	Public Sub ColumnClick(ByVal lvwSelect As ListView, ByVal ColumnHeader As Integer, Optional ByVal bDate As Boolean = False, Optional ByVal intSpecialSort As Integer = 0)
-		Dim lpSortIt As Integer
+	Public Sub ColumnClick(ByVal lvwSelect As ListView, ByVal intColumn As Integer, Optional ByVal bDate As Boolean = False, Optional ByVal intSpecialSort As Integer = 0)
+		Dim intSortOrder As Integer
 		
 		If lvwSelect Is Nothing Then
 			Exit Sub
 		End If
 		
 		With lvwSelect
-			lpSortIt = CInt(IIf(IsNumeric(.Tag), .Tag, 1))
-			If lpSortIt = 1 Then lpSortIt = 2 Else lpSortIt = 1
+			intSortOrder = CInt(IIf(IsNumeric(.Tag), .Tag, 1))
+			If intSortOrder = 1 Then intSortOrder = 2 Else intSortOrder = 1
 			If bDate Then
-				.ListViewItemSorter = New ListViewItemComparer(ColumnHeader, lpSortIt, True, 0, False)
+				.ListViewItemSorter = New ListViewItemComparer(intColumn, intSortOrder, True, 0, False)
 			Else
-				.ListViewItemSorter = New ListViewItemComparer(ColumnHeader, lpSortIt, False, intSpecialSort, False)
+				.ListViewItemSorter = New ListViewItemComparer(intColumn, intSortOrder, False, intSpecialSort, False)
 			End If
 			.Sort()
-			.Tag = lpSortIt
+			.Tag = intSortOrder
 		End With
 	End Sub
 	
