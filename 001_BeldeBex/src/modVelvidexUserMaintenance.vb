@@ -168,7 +168,7 @@ Module modVelvidexUserMaintenance
 		Dim strLevel As String
 		Dim strDisabled As String
 		Dim objDR As DataRow
-		Dim blnGetResults As Boolean
+		Dim blnWrongPassword As Boolean
 		
 		CheckUserTable = False
 		If IsNumeric(mstrCurrentUserId) Then
@@ -208,13 +208,13 @@ Module modVelvidexUserMaintenance
 						CheckUserTable = True
 						Exit Function
 					Else
-						blnGetResults = True
+						blnWrongPassword = True
 					End If
 				End If
 			End If
 		End With
 		
-		If blnGetResults Then
+		If blnWrongPassword Then
 			MsgBox("Incorrect password details entered.", MsgBoxStyle.Exclamation, mstrMessageCaption)
 		Else
 			MsgBox("Unrecognised user details entered.", MsgBoxStyle.Exclamation, mstrMessageCaption)
