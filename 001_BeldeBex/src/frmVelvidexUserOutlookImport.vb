@@ -147,6 +147,7 @@ PopulateData_Error:
         Dim strErrorReason As String
         Dim intCount As Integer
         Dim bytPassword(7) As Byte
+        Dim objRandom As System.Security.Cryptography.RandomNumberGenerator = System.Security.Cryptography.RandomNumberGenerator.Create()
 
         On Error GoTo ImportSelectedContacts_Error
 
@@ -261,7 +262,7 @@ PopulateData_Error:
                     ' Try to update the record
                     With objUser
                         ' Each account gets its own random password until the administrator sets one.
-                        System.Security.Cryptography.RandomNumberGenerator.Create().GetBytes(bytPassword)
+                        objRandom.GetBytes(bytPassword)
                         .UserPassword = BitConverter.ToString(bytPassword).Replace("-", "")
                         .UserName = strForenames & strSurname
                         .UserDisplayName = strForenames & " " & strSurname
